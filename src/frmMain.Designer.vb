@@ -1,0 +1,55 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents _ctxMnuItem_3 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_4 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_5 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_6 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_7 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_8 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_9 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_10 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_11 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_12 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_13 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_14 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_15 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_16 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_17 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_18 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_19 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_20 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_21 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_22 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_23 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_24 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_25 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_26 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_27 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_28 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_29 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_30 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_31 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_32 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_33 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_34 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_35 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_36 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_37 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_38 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_39 As DataGridViewTextBoxColumn
+    Friend WithEvents btnXChange As Button
+    Friend WithEvents btnSearchClose As Button
+    Friend WithEvents ToolTipSearch As ToolTip
+    Friend WithEvents btnSearch As Button
+    Friend WithEvents lblSearchCat As Label
+    Friend WithEvents cboSearchCat As ComboBox
+    Friend WithEvents lblSearchInfo As Label
+    Friend WithEvents _ctxMnuItem_1 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_2 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_40 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_41 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_42 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_43 As DataGridViewTextBoxColumn
+    Friend WithEvents _ctxMnuItem_44 As DataGridViewTextBoxColumn
+End Class
