@@ -319,7 +319,7 @@ Partial Public Class frmMain
             Else
                 ' Lets the closed dialog finish processing before the settings handler runs.
                 Application.DoEvents()
-                btnCettings_Click(Nothing, Nothing)
+                mnuOptionsSettings_Click(Nothing, Nothing)
                 If m_oLicense.m_eLicenseMode = ELicenseMode.ELM_TRIAL Then
                     Me.Text = m_szAppProductName + FORMAT_LBL_TRIAL_VERSION_OF + m_szAppProductVersion
                 Else
@@ -335,25 +335,6 @@ Partial Public Class frmMain
         m_oTrialEditionForm.Hide()
 
     End Sub
-#End Region
-
-#Region "Create VBScripts for IE automation"
-
-    Private Declare Function GetParent Lib "user32" (ByVal hwnd As Integer) As Integer
-    Private Declare Function GetWindowThreadProcessId Lib "user32" (ByVal hwnd As Integer, ByRef lpdwProcessId As Integer) As Integer
-    Private Declare Function GetWindow Lib "user32" (ByVal hwnd As Integer, ByVal wCmd As Integer) As Integer
-    Private Declare Function OpenProcess Lib "KERNEL32.dll" (ByVal dwAccess As Integer, ByVal b As Integer, ByVal dwPid As Integer) As Integer
-    Private Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Integer) As Integer
-    Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
-
-
-#End Region
-
-#Region "WinInet Declares and Constants"
-
-    Private Declare Function InternetSetOption Lib "wininet.dll" Alias "InternetSetOptionA" (ByVal hInternet As IntPtr, ByVal dwOption As Integer, ByVal lpBuffer As IntPtr, ByVal lpdwBufferLength As Integer) As Boolean
-
-
 #End Region
 
     ''' <summary>
@@ -430,7 +411,7 @@ Partial Public Class frmMain
                 ElseIf m_eProxyOption = EProxyOption.PS_MANUAL Then
                     'get a proxy from the list of yellow pages proxys to start with
                     'as this was a manual type of extraction
-                    iStatus = GetProxy(e)
+                    iStatus = ReplaceProxyServerWithAvailable(e)
                     If iStatus = ErrorCode.ERROR_SUCCESS Then
                         'we got a proxy
                         strURLPage = m_szProxyInUseAddress

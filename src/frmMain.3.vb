@@ -17,17 +17,6 @@ Partial Public Class frmMain
 
 #End Region
 
-#Region "API Declarations"
-
-    Private Declare Function GetParent Lib "user32" (ByVal hwnd As Integer) As Integer
-    Private Declare Function GetWindowThreadProcessId Lib "user32" (ByVal hwnd As Integer, ByRef lpdwProcessId As Integer) As Integer
-    Private Declare Function GetWindow Lib "user32" (ByVal hwnd As Integer, ByVal wCmd As Integer) As Integer
-    Private Declare Function OpenProcess Lib "KERNEL32.dll" (ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal dwProcessId As Integer) As Integer
-    Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
-    Private Declare Function InternetSetOption Lib "wininet.dll" Alias "InternetSetOptionA" (ByVal hInternet As IntPtr, ByVal dwOption As Integer, ByVal lpBuffer As IntPtr, ByVal lpdwBufferLength As Integer) As Boolean
-
-#End Region
-
 #Region "Private Member Methods"
 
     ''' <summary>
@@ -349,7 +338,7 @@ _Loop_Main:
                 DoStatusText(szCrawledPage)
 
                 ' extract search listing page
-                DoSearchForItemInit(CInt(oParse), szCrawledPage, _
+                RequestHTMLPage(CInt(oParse), szCrawledPage, _
                             modYPFree.m_YPFree_Search.GetSearchSequence(), _
                             szFullPageHTML, _
                             objHTTPINETStatusCode, False, False)
@@ -404,7 +393,7 @@ _Search_Failed:
                 DebugMsg(CInt(oParse), Application.StartupPath & "\Logs\Debug_" & Now.ToString("yyyyMMdd'.log'"), modYPFree.m_YPFree_db.m_szName & " - Crawler.vb - sub _ThreadProcYPFreeRunner", szErrMsg)
                 DoDisplayMain(0, szErrMsg, Color.Black, False, True)
 
-                DoSearchForItemInit(CInt(oParse), szCrawledPage, _
+                RequestHTMLPage(CInt(oParse), szCrawledPage, _
                         modYPFree.m_YPFree_Search.GetSearchSequence(), _
                         szFullPageHTML, _
                         objHTTPINETStatusCode, False, False)
@@ -508,7 +497,7 @@ _Process_Pages_Check_Paused:
                     ' Once the alternate fetch succeeded, every remaining page of this item uses
                     ' it. The flag is reset per item at the top of the loop.
                     If bUseAltFetch Then
-                        DoSearchForItemInit(CInt(oParse), szCrawledPage, String.Empty, szFullPageHTML, objHTTPINETStatusCode, False, True)
+                        RequestHTMLPage(CInt(oParse), szCrawledPage, String.Empty, szFullPageHTML, objHTTPINETStatusCode, False, True)
                         GoTo _Process_Pages
                     End If
 
@@ -527,7 +516,7 @@ _Process_Pages_Check_Paused:
 
             objHTTPINETStatusCode = 0
             szFullPageHTML = String.Empty
-            DoSearchForItemInit(CInt(oParse), szCrawledPage, String.Empty, szFullPageHTML, objHTTPINETStatusCode, False, True)
+            RequestHTMLPage(CInt(oParse), szCrawledPage, String.Empty, szFullPageHTML, objHTTPINETStatusCode, False, True)
             If objHTTPINETStatusCode <> HTTPINET_STATUS.STATUS_OK Then
                 GoTo _Save_Record
             End If

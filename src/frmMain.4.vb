@@ -98,11 +98,11 @@ Partial Public Class frmMain
                     End Try
                 End If
                 'Worker Thread Initialization
-                aryWorkerEvent = New Threading.AutoResetEvent(0) {}
+                m_eventCacheRequest = New Threading.AutoResetEvent(0) {}
                 ' Worker arrays shrink to a single slot (upper bound 0) until a project is started
                 ' again.
                 aryProjectId = New String(0) {}
-                aryWorkerStatus = New HTTPINET_STATUS(0) {}
+                m_eHTTPINET_STATUS = New HTTPINET_STATUS(0) {}
                 g_bMainFormRefresh = True
                 m_eAppState = EAppState.UserIdle
 
@@ -124,7 +124,7 @@ Partial Public Class frmMain
                 btnProjectStartStop.Text = TEXT_START
                 m_bLowProxyCountWarningShown = False
                 m_iTotalRecords = 0
-                EnableMenus(True, True, True, True, False, True, True, True, True)
+                EnableControls(True, True, True, True, False, True, True, True, True)
                 'check the internet date for Periodic License Mode
                 If m_oLicense.m_eLicenseMode = ELicenseMode.Periodic Then
                     ' For a periodic license the internet date is fetched again, and the license

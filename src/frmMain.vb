@@ -139,8 +139,8 @@ Partial Public Class frmMain
     Dim objLock4 As New Object
     Dim objLock5 As New Object
 
-    Dim fLicense As YelloCore.frmLicense
-    Dim fOptions As YelloCore.frmOptions
+    Dim m_frmLicenseInstance As YelloCore.frmLicense
+    Dim m_frmOptionsInstance As YelloCore.frmOptions
     Dim fSecondary As BribeNia.frmSecondary
 
     Dim fAddKeywordsFile As YelloCore.frmAddkeywordsFile
@@ -159,7 +159,7 @@ Partial Public Class frmMain
     ''' assigned.
     ''' </summary>
     Dim thdTask1, thdTask2, thdTask3, thdTask4 As Thread
-    Dim thdWorkers() As Thread
+    Dim aryThreadYP() As Thread
     Dim thdExtra1, thdExtra2 As Thread
 
     ''' <summary>
@@ -205,6 +205,7 @@ Partial Public Class frmMain
     ''' The handle and buffer are passed as IntPtr, and p3 is the buffer length in bytes.
     ''' </summary>
     Private Declare Function InternetSetOption Lib "wininet.dll" Alias "InternetSetOptionA" (ByVal p0 As IntPtr, ByVal p1 As Integer, ByVal p2 As IntPtr, ByVal p3 As Integer) As Boolean
+    Private Declare Function TerminateProcess Lib "kernel32" (ByVal hProcess As IntPtr, ByVal uExitCode As Integer) As Integer
 #End Region
 
     ''' <summary>
