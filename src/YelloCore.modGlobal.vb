@@ -114,10 +114,11 @@ Namespace Global.YelloCore
         Public Const FORMAT_HTML_PAGE_NAME_ES1_CONTINUE_EXT As String = ".htm"
 
         ''' <summary>
-        ''' The helper's command line: each argument stands in double quotes, so the separator is
-        ''' quote, space, quote, and a double quote inside a URL is swapped for %22.
+        ''' The helper's command line: its fields are joined by a quoted space, so they reach the
+        ''' helper as one line with every empty field kept; a double quote inside a URL is swapped
+        ''' for %22.
         ''' </summary>
-        Public Const FILENAME_CNET_WININET_CMD As String = "\CNetWinInetCmd.exe """
+        Public Const FILENAME_CNET_WININET_CMD As String = "\CNetWinInetCmd.exe "
         Public Const FILENAME_VB_SCRIPTS_WORKAROUND_DOUBLE_QUOTES As String = """ """
         Public Const FILENAME_VB_SCRIPTS_WORKAROUND_DOUBLE_QUOTES_REPLACE As String = "%22"
         Public Const FILENAME_VB_SCRIPTS_WORKAROUND_PROXY As String = FILENAME_VB_SCRIPTS_WORKAROUND_DOUBLE_QUOTES
