@@ -114,16 +114,15 @@ Namespace Global.YelloCore
         Public Const FORMAT_HTML_PAGE_NAME_ES1_CONTINUE_EXT As String = ".htm"
 
         ''' <summary>
-        ''' The helper's command line: its fields are joined by a quoted space, so they reach the
-        ''' helper as one line with every empty field kept; a double quote inside a URL is swapped
-        ''' for %22.
+        ''' The helper's command line: its fields are joined by a quoted "|", so they reach the helper
+        ''' as one line with every empty field kept; a quoted "|" inside a URL is swapped for %22.
         ''' </summary>
         Public Const FILENAME_CNET_WININET_CMD As String = "\CNetWinInetCmd.exe "
-        Public Const FILENAME_VB_SCRIPTS_WORKAROUND_DOUBLE_QUOTES As String = """ """
+        Public Const FILENAME_VB_SCRIPTS_WORKAROUND_DOUBLE_QUOTES As String = """|"""
         Public Const FILENAME_VB_SCRIPTS_WORKAROUND_DOUBLE_QUOTES_REPLACE As String = "%22"
         Public Const FILENAME_VB_SCRIPTS_WORKAROUND_PROXY As String = FILENAME_VB_SCRIPTS_WORKAROUND_DOUBLE_QUOTES
         Public Const FILENAME_VB_SCRIPTS_WORKAROUND_HTML_PAGE As String = FILENAME_VB_SCRIPTS_WORKAROUND_DOUBLE_QUOTES
-        Public Const FILENAME_VB_SCRIPTS_WORKAROUND_NO_HTML_PAGE As String = """ """" """
+        Public Const FILENAME_VB_SCRIPTS_WORKAROUND_NO_HTML_PAGE As String = """||"""
         Public Const FILENAME_VB_SCRIPTS_WORKAROUND_TRAPPED_NOT_CHECKED As String = FILENAME_VB_SCRIPTS_WORKAROUND_DOUBLE_QUOTES
         Public Const FILENAME_TRAPPED_CHECKED As String = "Trapped"
         Public Const FILENAME_CNETCMD As String = "\CNetCmd.txt"

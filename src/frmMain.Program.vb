@@ -55,8 +55,12 @@ Partial Public Class frmMain
 
     Private Sub frmMain_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
         m_bAppExitCalled = True
-        If m_tmrHelperAnswers IsNot Nothing Then m_tmrHelperAnswers.Dispose()
         m_moDatabase.Close()
+    End Sub
+
+    Private Sub frmMain_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        m_bAppExitCalled = True
+        If m_tmrHelperAnswers IsNot Nothing Then m_tmrHelperAnswers.Dispose()
     End Sub
 
     Private Sub cmdOptions_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOptions.Click

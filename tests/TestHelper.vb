@@ -16,6 +16,10 @@ Friend Module Reach
         Return o.GetType().GetField(szName, ANY).GetValue(o)
     End Function
 
+    Public Sub SetPrivate(ByVal o As Object, ByVal szName As String, ByVal oValue As Object)
+        o.GetType().GetField(szName, ANY).SetValue(o, oValue)
+    End Sub
+
     ''' <summary>A main window after its Load, as the program starts it, without the dialogs of Shown.</summary>
     Public Function LoadedMainWindow() As frmMain
         Dim f As New frmMain

@@ -4,6 +4,6 @@
 set -eu
 cd "$(dirname "$0")/.."
 dotnet build tests/BribeNia.Tests.vbproj -nologo -v quiet
-cp -r "$HOME/.nuget/packages/nunit.consolerunner/3.16.3/tools/." tests/bin/
+cp -r "$HOME/.nuget/packages/nunit.consolerunner/3.16.3/tools/." bin/CNetWinInetCmd.exe tests/bin/
 cd tests/bin
-MONO_IOMAP=all mono nunit3-console.exe BribeNia.Tests.dll --inprocess --noresult "$@"
+MONO_IOMAP=all mono nunit3-console.exe BribeNia.Tests.dll --inprocess --domain=None --noresult "$@"

@@ -7,12 +7,13 @@ Imports System.Net
 
 Module Program
 
-    ' The command line holds, one space between: window, slot, base URL, next URL, proxy, use
+    ' The command line holds, "|" between: window, slot, base URL, next URL, proxy, use
     ' proxy, page file, proxy in use, window name, trapped, user agent ("-" stands for an empty
     ' next URL or no proxy).
     Function Main(ByVal aCommandLine() As String) As Integer
-        Dim aArgs() As String = String.Join(" ", aCommandLine).Split(New Char() {" "c}, 11)
-        Dim szFolder As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Cache")
+        Dim aArgs() As String = String.Join(" ", aCommandLine).Split("|"c)
+        Dim szProgram As String = Reflection.Assembly.GetEntryAssembly().Location.Replace("\"c, Path.DirectorySeparatorChar)
+        Dim szFolder As String = Path.Combine(Path.GetDirectoryName(szProgram), "Cache")
         Dim szUrl As String = aArgs(2).Replace("%22", """")
         If aArgs(3) <> "-" Then szUrl = aArgs(3) & Web.HttpUtility.UrlEncode(szUrl)
         Dim iStatus As Integer = 0
@@ -43,6 +44,7 @@ Module Program
         Directory.CreateDirectory(szFolder)
         Dim szAnswer As String = Path.Combine(szFolder, "Answer_" & aArgs(0) & "_" & aArgs(1))
         File.WriteAllText(szAnswer & ".tmp", iStatus & vbLf & szPage)
+        If File.Exists(szAnswer & ".htm") Then File.Delete(szAnswer & ".htm")
         File.Move(szAnswer & ".tmp", szAnswer & ".htm")
         Return 0
     End Function
