@@ -8,17 +8,17 @@ Namespace Global.YelloCore
         Inherits Form
         Public m_bOkay As Boolean
         Public m_iTotalRecordsMax As Integer = -1
-        Public lblExtractModeFast As New Label, lblExtractModeDetail As New Label
-        Public optExtractModeFast As New RadioButton With {.Text = "Fast"}, optExtractModeDetail As New RadioButton With {.Text = "Detail"}
+        Public lblExtractModeFast As New Label With {.AutoSize = True}, lblExtractModeDetail As New Label With {.AutoSize = True}
+        Public optExtractModeFast As New RadioButton With {.Text = "Fast", .AutoSize = True}, optExtractModeDetail As New RadioButton With {.Text = "Detail", .AutoSize = True}
         Public chkWebsiteGenericExtract As New CheckBox With {.Text = "Crawl each business website"}
         Public chkIndexPageTextLog As New CheckBox With {.Text = "Log index pages as text"}
         Public chkIndexPageImageLog As New CheckBox With {.Text = "Keep index pages"}
         Public gpMaxConcurrentWorkers As New GroupBox With {.Text = "Workers", .Width = 280, .Height = 90}
         Public tbrPcPower As New TrackBar With {.Minimum = 0, .Maximum = 3, .Width = 250, .Location = New Point(10, 18)}
         Public lblWorkerProc0 As New Label, lblWorkerProc1 As New Label, lblWorkerProc2 As New Label, lblWorkerProc3 As New Label
-        Public optExtractAllRecords As New RadioButton With {.Text = "Extract all records"}
-        Public optTotalRecordsMax As New RadioButton With {.Text = "Records at most"}
-        Public txtTotalRecordsMax As New TextBox
+        Public optExtractAllRecords As New RadioButton With {.Text = "Extract all records", .AutoSize = True}
+        Public optTotalRecordsMax As New RadioButton With {.Text = "Records at most", .AutoSize = True}
+        Public txtTotalRecordsMax As New TextBox With {.Width = 120}
         Public chkRemoveDupRecord As New CheckBox With {.Text = "Remove duplicate records"}
         Public chkLeadsSponsorAds As New CheckBox With {.Text = "Sponsor listings"}
         Public txtExportFolder As New TextBox, cboExportTo As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList}
@@ -55,10 +55,16 @@ Namespace Global.YelloCore
                          Return FormLayout.Column(t)
                      End Function
             Dim p As FlowLayoutPanel = pg("Extraction")
-            For Each c As Control In New Control() {lblExtractModeFast, optExtractModeFast, lblExtractModeDetail, optExtractModeDetail, chkWebsiteGenericExtract, chkIndexPageTextLog, chkIndexPageImageLog, optExtractAllRecords, optTotalRecordsMax}
+            ' each choice of radio buttons stands in a panel of its own
+            Dim pMode As New FlowLayoutPanel With {.FlowDirection = FlowDirection.TopDown, .AutoSize = True}
+            pMode.Controls.AddRange(New Control() {lblExtractModeFast, optExtractModeFast, lblExtractModeDetail, optExtractModeDetail})
+            FormLayout.Add(p, "", pMode)
+            For Each c As Control In New Control() {chkWebsiteGenericExtract, chkIndexPageTextLog, chkIndexPageImageLog}
                 FormLayout.Add(p, "", c)
             Next
-            FormLayout.Add(p, "", txtTotalRecordsMax)
+            Dim pRecords As New FlowLayoutPanel With {.FlowDirection = FlowDirection.TopDown, .AutoSize = True}
+            pRecords.Controls.AddRange(New Control() {optExtractAllRecords, optTotalRecordsMax, txtTotalRecordsMax})
+            FormLayout.Add(p, "", pRecords)
             FormLayout.Add(p, "", chkRemoveDupRecord)
             FormLayout.Add(p, "", chkLeadsSponsorAds)
             gpMaxConcurrentWorkers.Controls.Add(tbrPcPower)

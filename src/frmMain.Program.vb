@@ -49,6 +49,7 @@ Partial Public Class frmMain
     Private Sub frmMain_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Application.DoEvents()
         If m_oLicense.m_eLicenseMode = ELicenseMode.ELM_TRIAL Then ChooseEdition()
+        DisplayLicenseStatus()
         ExtractYellowPagesData()
         InitAndStartYPFreeRunner()
     End Sub

@@ -71,6 +71,7 @@ Public Class DialogTests
             Assert.That(m_iOptionRecordsToExtractMax, [Is].EqualTo(25))
             Assert.That(m_alFilterEmails.ToArray(), [Is].EqualTo(New Object() {"a@x.test", "b@x.test"}))
             Assert.That(m_iMaxConcurrentWorker, [Is].EqualTo(5))
+            Assert.That(m_bOptionExtractIndexPageOnly, [Is].True)
             Dim szShown As String = Nothing
             Answer(Function(d) TypeOf d Is YelloCore.frmOptions,
                    Sub(d)
