@@ -179,7 +179,6 @@ Partial Public Class frmMain
     ''' <summary>Hands the keyword items to the database queue and starts one website worker per worker index.</summary>
     Private Sub _ThreadProcYPFreeRunner(ByVal oKeywordItems As Object)
         m_clsYTFreeDB.AddKeywordItems(CType(oKeywordItems, ArrayList))
-        If m_eAppState = EAppState.EAS_READY Then m_eAppState = EAppState.ProjectRunning
         DoSetKeywordsScrapeState(EKeywordsScrapeState.enumKeywordsScrapeStateRunning)
         aryThreadYP = New Thread(m_iMaxConcurrentWorker - 1) {}
         For i As Integer = 0 To m_iMaxConcurrentWorker - 1
