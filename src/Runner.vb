@@ -102,27 +102,24 @@ Public Class clsKeywordItem
         If lst.Count > 0 Then WebsitePhone = lst(0)
     End Sub
 
-    ''' <summary>The second and third e-mails: those other than the first, in page order.</summary>
-    Public Sub ExtractEmails(ByVal szPage As String, ByVal szHtml As String, ByVal bAppend As Boolean)
-        For Each szEmail As String In EmailsOf(szHtml)
-            If szEmail = Email OrElse szEmail = Email2 OrElse szEmail = Email3 Then Continue For
-            If Email2 = String.Empty Then
-                Email2 = szEmail
-            ElseIf Email3 = String.Empty Then
-                Email3 = szEmail
+    ''' <summary>Puts the values other than the first into the second and third places, in page order.</summary>
+    Private Shared Sub FillSecondAndThird(ByVal lstValues As List(Of String), ByVal szFirst As String, ByRef szSecond As String, ByRef szThird As String)
+        For Each szValue As String In lstValues
+            If szValue = szFirst OrElse szValue = szSecond OrElse szValue = szThird Then Continue For
+            If szSecond = String.Empty Then
+                szSecond = szValue
+            ElseIf szThird = String.Empty Then
+                szThird = szValue
             End If
         Next
     End Sub
 
+    Public Sub ExtractEmails(ByVal szPage As String, ByVal szHtml As String, ByVal bAppend As Boolean)
+        FillSecondAndThird(EmailsOf(szHtml), Email, Email2, Email3)
+    End Sub
+
     Public Sub ExtractPhones(ByVal szPage As String, ByVal szHtml As String, ByVal bAppend As Boolean)
-        For Each szPhone As String In PhonesOf(szHtml)
-            If szPhone = WebsitePhone OrElse szPhone = Phone2 OrElse szPhone = Phone3 Then Continue For
-            If Phone2 = String.Empty Then
-                Phone2 = szPhone
-            ElseIf Phone3 = String.Empty Then
-                Phone3 = szPhone
-            End If
-        Next
+        FillSecondAndThird(PhonesOf(szHtml), WebsitePhone, Phone2, Phone3)
     End Sub
 
     ''' <summary>The first link to the social site into its field (Facebook or Twitter).</summary>

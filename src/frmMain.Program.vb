@@ -77,14 +77,10 @@ Partial Public Class frmMain
         If m_frmBrowser Is Nothing Then m_frmBrowser = New BrowserForm
         m_frmBrowser.ShowDialog(Me)
         If m_frmBrowser.MatchCount >= 0 Then
-            dgExtractionStatus.Rows.Add(dgExtractionStatus.Rows.Count + 1, StripProxy(m_frmBrowser.LastUrl), UrlHelperName(m_frmBrowser.LastUrl), m_frmBrowser.StartPage, m_frmBrowser.CountText, _
+            dgExtractionStatus.Rows.Add(dgExtractionStatus.Rows.Count + 1, StripProxy(m_frmBrowser.LastUrl), LanlezaCore.UrlHelper.GetArchiveSiteName(m_frmBrowser.LastUrl), m_frmBrowser.StartPage, m_frmBrowser.CountText, _
                 Now.ToString(FORMAT_DATE_TIME_US_FULL), m_frmBrowser.MatchCount, 0, 0, m_iTotalRecords, FORMAT_NOT_AVAILABLE, FORMAT_NOT_COMPLETED, FORMAT_NOT_AVAILABLE)
         End If
     End Sub
-
-    Private Function UrlHelperName(ByVal szUrl As String) As String
-        Return LanlezaCore.UrlHelper.GetArchiveSiteName(szUrl)
-    End Function
 
     Private Sub picCompare_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles picCompare.Click
         Using oHelp As New frmHelpAdd
