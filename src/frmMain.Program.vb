@@ -76,6 +76,7 @@ Partial Public Class frmMain
     Private Sub cmdKeywordsAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdKeywordsAdd.Click
         If m_frmBrowser Is Nothing Then m_frmBrowser = New BrowserForm
         m_frmBrowser.ShowDialog(Me)
+        Me.Enabled = True
         If m_frmBrowser.MatchCount >= 0 Then
             dgExtractionStatus.Rows.Add(dgExtractionStatus.Rows.Count + 1, StripProxy(m_frmBrowser.LastUrl), LanlezaCore.UrlHelper.GetArchiveSiteName(m_frmBrowser.LastUrl), m_frmBrowser.StartPage, m_frmBrowser.CountText, _
                 Now.ToString(FORMAT_DATE_TIME_US_FULL), m_frmBrowser.MatchCount, 0, 0, m_iTotalRecords, FORMAT_NOT_AVAILABLE, FORMAT_NOT_COMPLETED, FORMAT_NOT_AVAILABLE)
@@ -104,18 +105,18 @@ Partial Public Class frmMain
         EnableControls(True, True, True, True, False, True, True, True, True)
     End Sub
 
-    ''' <summary>Enables the main window's controls: start, settings, licence, add keywords, then the menus.</summary>
+    ''' <summary>Enables the main window's controls: start, settings, licence, add keywords, compare, the project grid, then the menus.</summary>
     Private Sub EnableControls(ByVal bStart As Boolean, ByVal bSettings As Boolean, ByVal bLicense As Boolean, ByVal bKeywordsAdd As Boolean, ByVal bCompare As Boolean, _
-                               ByVal bProject As Boolean, ByVal bTool As Boolean, ByVal bHelp As Boolean, ByVal bGrid As Boolean)
+                               ByVal bProjects As Boolean, ByVal bTool As Boolean, ByVal bHelp As Boolean, ByVal bProjectMenu As Boolean)
         btnStart.Enabled = bStart
         btnCettings.Enabled = bSettings
         cmdLicense.Enabled = bLicense
         cmdKeywordsAdd.Enabled = bKeywordsAdd
         picCompare.Enabled = bCompare Or bKeywordsAdd
-        mnuProject.Enabled = bProject
+        dgvProjects.Enabled = bProjects
         mnuTool.Enabled = bTool
         mnuHelp.Enabled = bHelp
-        dgExtractionStatus.Enabled = bGrid
+        mnuProject.Enabled = bProjectMenu
     End Sub
 
 #Region "Page-fetch helper answers"

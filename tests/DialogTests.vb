@@ -156,6 +156,7 @@ Public Class DialogTests
             Assert.That(szTitle, Does.Contain("Direct to Internet"))
             Assert.That(bToolbarShown And bLetterRefused And bDigitTaken)
             Assert.That(f.dgvMain.Rows.Count, [Is].EqualTo(0))
+            Assert.That(f.Enabled, [Is].True)
         End Using
     End Sub
 

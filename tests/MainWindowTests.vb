@@ -47,7 +47,7 @@ Public Class MainWindowTests
             Assert.That(m_eAppState, [Is].EqualTo(EAppState.ePAUSED))
             Assert.That(f.cmdStart.Text, [Is].EqualTo(FORMAT_DOUBLE_CLICK_TO_CONTINUE))
             Assert.That(File.Exists(StartupFile(FILENAME_WAITING_RECORDS_ON_DISK)), [Is].False)
-
+            Assert.That(f.dgvMain.Enabled, [Is].True)
             CallPrivate(f.dgvMain, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, 1))
             Assert.That(m_eAppState, [Is].EqualTo(EAppState.ProjectRunning))
             Assert.That(f.cmdStart.Text, [Is].EqualTo(TEXT_START))
