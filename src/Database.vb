@@ -44,7 +44,9 @@ Public Class clsYTFreeDB
         End SyncLock
     End Sub
 
+    ''' <summary>An empty location was saved as the placeholder that _Save_Record gives it.</summary>
     Public Function IsExtracted(ByVal szKeyword As String, ByVal szLocation As String) As Boolean
+        If szLocation = String.Empty Then szLocation = FORMAT_NOT_AVAILABLE
         SyncLock m_oLock
             For Each oRow As DataRow In Output.Rows
                 If CStr(oRow("SearchKeyword")) = szKeyword AndAlso CStr(oRow("SearchLocation")) = szLocation Then Return True

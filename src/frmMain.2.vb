@@ -420,10 +420,11 @@ Partial Public Class frmMain
                     ElseIf iStatus = ErrorCode.EC_PROXIES_EXPIRED Then
                         'we have proxies to use but they have been used up, so 
                         'we need to delay here until we can get another one
-                        'just sleep the thread until aproxy expire time is met
-                        While 1 = 1
+                        'sleep the thread until the proxy monitor puts one back online, then ask for it again
+                        While GetActiveProxyCount() = 0
                             Threading.Thread.Sleep(5000)
                         End While
+                        Continue Do
                     End If
                 ElseIf m_eProxyOption = EProxyOption.PS_AUTOMATIC Then
                     strURLPage = m_szProxyInUseAddress

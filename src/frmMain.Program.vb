@@ -218,10 +218,10 @@ Partial Public Class frmMain
         txtDisplay.AppendText(szText & IIf(bNewLine, vbCrLf, ""))
     End Sub
 
-    ''' <summary>Adds the record as a row of the output grid.</summary>
+    ''' <summary>Adds the record as a row of the output grid, before the worker goes on to clear the item.</summary>
     Private Sub DoDisplayOutputRecord(ByVal oItem As clsKeywordItem, ByVal szId As String, ByVal szDate As String, ByVal szKeyword As String, ByVal szLocation As String)
         If Me.InvokeRequired Then
-            Me.BeginInvoke(New Action(Of clsKeywordItem, String, String, String, String)(AddressOf DoDisplayOutputRecord), oItem, szId, szDate, szKeyword, szLocation)
+            Me.Invoke(New Action(Of clsKeywordItem, String, String, String, String)(AddressOf DoDisplayOutputRecord), oItem, szId, szDate, szKeyword, szLocation)
             Exit Sub
         End If
         Dim iRow As Integer = dgvDisplay.Rows.Add()
@@ -265,24 +265,36 @@ Partial Public Class frmMain
         txtProxyTotal.Text = CStr(m_dicProxyList.Count)
     End Sub
 
-    ''' <summary>Counts the request's result on its proxy and adds a row to the proxy grid.</summary>
+    ''' <summary>
+    ''' Counts the request's result on its proxy and adds a row to the proxy grid with the counts as
+    ''' they are after this request. Any answer of the site counts for the proxy; no answer or the
+    ''' helper's time-out counts against it and takes it offline.
+    ''' </summary>
     Private Sub AddNewProxyStatsRow(ByVal iWorker As Integer, ByVal szProxy As String, ByVal dtUsed As Date, ByVal eStatus As HTTPINET_STATUS)
         Dim oItem As clsProxyListItem = Nothing
+        Dim aRow() As Object
         SyncLock m_oSyncLockProxyInUseAddress
             If Not m_dicProxyList.TryGetValue(szProxy, oItem) Then Exit Sub
-            If eStatus = HTTPINET_STATUS.STATUS_OK Then
+            If eStatus <> HTTPINET_STATUS.HTTP_STATUS_NONE AndAlso eStatus <> HTTPINET_STATUS.REQUEST_TIMEOUT Then
                 oItem.m_iSuccessCount += 1
                 oItem.m_eProxyState = EProxyStatus.enumProxyStateOnline
             Else
                 oItem.m_iFailCount += 1
                 oItem.m_eProxyState = EProxyStatus.enumProxyStateOffline
             End If
+            aRow = New Object() {szProxy, iWorker, dtUsed.ToString(FORMAT_DATE_TIME_US_FULL), oItem.m_iSuccessCount, oItem.m_iFailCount, oItem.SuccessRate.ToString("0.00"), oItem.m_eProxyState.ToString}
         End SyncLock
-        Me.BeginInvoke(New Action(Sub()
-                                      dgvProxyList.Rows.Add(szProxy, iWorker, dtUsed.ToString(FORMAT_DATE_TIME_US_FULL), oItem.m_iSuccessCount, oItem.m_iFailCount, oItem.SuccessRate.ToString("0.00"), oItem.m_eProxyState.ToString)
-                                      txtProxyOnline.Text = CStr(GetActiveProxyCount())
-                                      txtProxyOffline.Text = CStr(m_dicProxyList.Count - GetActiveProxyCount())
-                                  End Sub))
+        Me.BeginInvoke(New Action(Sub() dgvProxyList.Rows.Add(aRow)))
+        DisplayProxyCounts()
+    End Sub
+
+    Private Sub DisplayProxyCounts()
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New Action(AddressOf DisplayProxyCounts))
+            Exit Sub
+        End If
+        txtProxyOnline.Text = CStr(GetActiveProxyCount())
+        txtProxyOffline.Text = CStr(m_dicProxyList.Count - GetActiveProxyCount())
     End Sub
 
     Private Function FindBestProxySuccssRate(ByVal alProxies As ArrayList) As Double
@@ -303,6 +315,7 @@ Partial Public Class frmMain
                 Next
             End SyncLock
         Loop Until GetActiveProxyCount() > 0
+        DisplayProxyCounts()
         m_thrdMonitorProxy = Nothing
     End Sub
 

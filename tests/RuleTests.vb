@@ -77,25 +77,59 @@ Public Class RuleTests
         m_szProxyInUseAddress = String.Empty
     End Sub
 
+    ''' <summary>A main window whose proxy list is the one proxy given, as Settings and LoadProxyList make it.</summary>
+    Private Shared Function WindowWithOneProxy(ByVal szProxy As String) As frmMain
+        Dim f As frmMain = LoadedMainWindow()
+        m_eProxyOption = EProxyOption.List
+        m_dicProxyList.Clear()
+        m_dicProxyList.Add(szProxy, New clsProxyListItem(szProxy))
+        m_szPrimaryProxyAddress = szProxy
+        Return f
+    End Function
+
     <Test>
-    Public Sub RequestHTMLPage_WithAProxyListAddsAStatsRowForTheProxy()
+    Public Sub RequestHTMLPage_WithAProxyListAddsAStatsRowForTheProxyAndASite404KeepsItOnline()
         Using oSite As New LocalSite
             oSite.Add("/page", "<p>through the proxy</p>")
-            Using f As frmMain = LoadedMainWindow()
-                m_eProxyOption = EProxyOption.List
-                Dim szProxy As String = oSite.Root.Replace("http://", "")
-                m_dicProxyList.Clear()
-                m_dicProxyList.Add(szProxy, New clsProxyListItem(szProxy))
-                m_szPrimaryProxyAddress = szProxy
+            Dim szProxy As String = oSite.Root.Replace("http://", "")
+            Using f As frmMain = WindowWithOneProxy(szProxy)
+                Dim aMissing() As Object = {0, oSite.Root & "/missing", "", "", HTTPINET_STATUS.HTTP_STATUS_NONE, False, False}
                 Dim aArgs() As Object = {0, oSite.Root & "/page", "", "", HTTPINET_STATUS.HTTP_STATUS_NONE, False, False}
+                CallPrivate(f, "RequestHTMLPage", aMissing)
                 CallPrivate(f, "RequestHTMLPage", aArgs)
+                WaitFor(Function() f.dgvProxyList.Rows.Count > 2, 5)
+                m_eProxyOption = EProxyOption.None
+                m_dicProxyList.Clear()
+                Assert.That(aMissing(4), [Is].EqualTo(HTTPINET_STATUS.NOT_FOUND))
+                Assert.That(aArgs(4), [Is].EqualTo(HTTPINET_STATUS.STATUS_OK))
+                Assert.That(CStr(aArgs(3)), Does.Contain("through the proxy"))
+                Assert.That(f.dgvProxyList.Rows.Count, [Is].EqualTo(3))
+                For i As Integer = 0 To 2
+                    Assert.That(f.dgvProxyList.Rows(i).Cells("colProxy").Value, [Is].EqualTo(szProxy))
+                    Assert.That(f.dgvProxyList.Rows(i).Cells("colSuccessCount").Value, [Is].EqualTo(i + 1))
+                    Assert.That(f.dgvProxyList.Rows(i).Cells("colProxyStatus").Value, [Is].EqualTo(EProxyStatus.enumProxyStateOnline.ToString))
+                Next
+            End Using
+        End Using
+    End Sub
+
+    <Test>
+    Public Sub RequestHTMLPage_WhenEveryProxyIsOfflineWaitsForTheMonitorThenGoesOn()
+        Using oSite As New LocalSite
+            oSite.Add("/page", "<p>through the proxy</p>")
+            Dim szProxy As String = oSite.Root.Replace("http://", "")
+            Using f As frmMain = WindowWithOneProxy(szProxy)
+                CallPrivate(f, "ReplaceProxyServerWithAvailable", 0)
+                m_dicProxyList(szProxy).m_eProxyState = EProxyStatus.enumProxyStateOffline
+                Dim aArgs() As Object = {0, oSite.Root & "/page", "", "", HTTPINET_STATUS.HTTP_STATUS_NONE, False, False}
+                Dim t As New Threading.Thread(Sub() CallPrivate(f, "RequestHTMLPage", aArgs)) With {.IsBackground = True}
+                t.Start()
+                WaitFor(Function() Not t.IsAlive, 50)
                 WaitFor(Function() f.dgvProxyList.Rows.Count > 0, 5)
                 m_eProxyOption = EProxyOption.None
                 m_dicProxyList.Clear()
                 Assert.That(aArgs(4), [Is].EqualTo(HTTPINET_STATUS.STATUS_OK))
-                Assert.That(CStr(aArgs(3)), Does.Contain("through the proxy"))
-                Assert.That(f.dgvProxyList.Rows(0).Cells("colProxy").Value, [Is].EqualTo(szProxy))
-                Assert.That(f.dgvProxyList.Rows(0).Cells("colSuccessCount").Value, [Is].EqualTo(1))
+                Assert.That(f.txtProxyOnline.Text, [Is].EqualTo("1"))
             End Using
         End Using
     End Sub

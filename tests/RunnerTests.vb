@@ -80,4 +80,35 @@ Public Class RunnerTests
         End Using
     End Sub
 
+    <Test>
+    Public Sub Runner_WithAProxyEachRowShowsItsOwnRecord()
+        File.WriteAllLines(StartupFile(PATH_KEYWORDS_FILE), New String() {"plumber" & vbTab & "Springfield" & vbTab & m_oSite.Root & "/", _
+                                                                           "roofer" & vbTab & "Perth" & vbTab & m_oSite.Root & "/roof"})
+        Using f As frmMain = MainWindow(True)
+            m_eProxyOption = EProxyOption.Custom
+            m_szProxyInUseAddress = m_oSite.Root.Replace("http://", "")
+            CallPrivate(f, "InitAndStartYPFreeRunner")
+            WaitFor(Function() f.dgvDisplay.Rows.Count >= 2, 40)
+            m_eProxyOption = EProxyOption.None
+            Assert.That(f.dgvDisplay.Rows(0).Cells("colBusinessName").Value, [Is].EqualTo("Acme Plumbing"))
+            Assert.That(f.dgvDisplay.Rows(0).Cells("colEmail").Value, [Is].EqualTo("info@acme.test;sales@acme.test;N/A"))
+            Assert.That(f.dgvDisplay.Rows(1).Cells("colBusinessName").Value, [Is].EqualTo("Top Roofing"))
+        End Using
+    End Sub
+
+    <Test>
+    Public Sub Runner_AKeywordOnlyLineIsSavedOnceAcrossTwoStarts()
+        File.WriteAllLines(StartupFile(PATH_KEYWORDS_FILE), New String() {"electrician"})
+        Using f As frmMain = MainWindow(True)
+            CallPrivate(f, "InitAndStartYPFreeRunner")
+            WaitFor(Function() f.dgvDisplay.Rows.Count >= 1, 40)
+            Assert.That(f.dgvDisplay.Rows.Count, [Is].EqualTo(1))
+        End Using
+        Using f As frmMain = LoadedMainWindow()
+            Dim alItems As New ArrayList
+            CType(GetPrivate(f, "m_clsYFreeRunner"), clsYTFreeRunner).LoadAllKeywordItemsNotExtracted(alItems)
+            Assert.That(alItems.Count, [Is].EqualTo(0))
+        End Using
+    End Sub
+
 End Class
