@@ -126,8 +126,8 @@ Namespace Global.YelloCore
 
         Public Sub SetExportMultiItemsDelimitedChar(ByVal iIndex As Integer)
             cboExportMultiItemsDelimitedChar.SelectedIndex = Math.Max(0, Math.Min(cboExportMultiItemsDelimitedChar.Items.Count - 1, iIndex))
-            If cboExportTo.SelectedIndex < 0 Then cboExportTo.SelectedIndex = m_eOptionExportFormat
-            If cboCsvValueSeparator.SelectedIndex < 0 Then cboCsvValueSeparator.SelectedIndex = m_eExportCsvValueSeparator
+            cboExportTo.SelectedIndex = m_eOptionExportFormat
+            cboCsvValueSeparator.SelectedIndex = m_eExportCsvValueSeparator
         End Sub
 
         ''' <summary>Lists the export columns, those of the saved export fields checked (all when none is saved).</summary>

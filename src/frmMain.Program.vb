@@ -32,12 +32,7 @@ Partial Public Class frmMain
         LoadProxyList()
         m_iMainWindowHandle = Me.Handle.ToInt32
         Me.Text = modApp.m_oAppProfile.GetAppTitle()
-        m_eventCacheRequest = New AutoResetEvent(m_iMaxConcurrentWorker - 1) {}
-        For i As Integer = 0 To m_iMaxConcurrentWorker - 1
-            m_eventCacheRequest(i) = New AutoResetEvent(False)
-        Next
-        m_rHtmlPage = New String(m_iMaxConcurrentWorker - 1) {}
-        m_eHTTPINET_STATUS = New HTTPINET_STATUS(m_iMaxConcurrentWorker - 1) {}
+        SetUpWorkerSlots()
         m_eventCacheRequestContinue = New AutoResetEvent(False)
         m_eventCacheRequestAddNew = New AutoResetEvent(False)
         Directory.CreateDirectory(Application.StartupPath & SUBDIRECTORY_CACHE)
@@ -49,9 +44,35 @@ Partial Public Class frmMain
     Private Sub frmMain_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Application.DoEvents()
         If m_oLicense.m_eLicenseMode = ELicenseMode.ELM_TRIAL Then ChooseEdition()
+        SetUpWorkerSlots()
         DisplayLicenseStatus()
+        DisplayProjectStatGUIHandler()
         ExtractYellowPagesData()
-        InitAndStartYPFreeRunner()
+        If m_eAppState <> EAppState.EAS_EXPIRED Then InitAndStartYPFreeRunner()
+    End Sub
+
+    ''' <summary>
+    ''' Holds the worker count to the chosen edition's table by the settings dialog's rule (Lite
+    ''' 2/3/4/5, Pro 3/5/8/10, Unlimited 3/6/10/15; a count outside it becomes its first one),
+    ''' whatever the settings file says, and gives each worker its page-fetch slot.
+    ''' </summary>
+    Private Sub SetUpWorkerSlots()
+        Dim aCounts() As Integer = Nothing
+        Select Case m_oLicense.m_eAppEdition
+            Case EAppEdition.Lite
+                aCounts = New Integer() {2, 3, 4, 5}
+            Case EAppEdition.Pro
+                aCounts = New Integer() {3, 5, 8, 10}
+            Case EAppEdition.Unlimited
+                aCounts = New Integer() {3, 6, 10, 15}
+        End Select
+        If aCounts IsNot Nothing AndAlso Array.IndexOf(aCounts, m_iMaxConcurrentWorker) < 0 Then m_iMaxConcurrentWorker = aCounts(0)
+        m_eventCacheRequest = New AutoResetEvent(m_iMaxConcurrentWorker - 1) {}
+        For i As Integer = 0 To m_iMaxConcurrentWorker - 1
+            m_eventCacheRequest(i) = New AutoResetEvent(False)
+        Next
+        m_rHtmlPage = New String(m_iMaxConcurrentWorker - 1) {}
+        m_eHTTPINET_STATUS = New HTTPINET_STATUS(m_iMaxConcurrentWorker - 1) {}
     End Sub
 
     Private Sub frmMain_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing

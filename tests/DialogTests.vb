@@ -52,6 +52,38 @@ Public Class DialogTests
     End Sub
 
     <Test>
+    Public Sub ChooseEdition_TheFilesWorkerCountIsHeldToTheEditionsTable()
+        File.AppendAllText(StartupFile(PATH_OPTIONS_FILE), vbCrLf & "MaxConcurrentWorker=50" & vbCrLf)
+        DeleteAllYPCacheFiles()
+        Using f As frmMain = LoadedMainWindow()
+            ShownChoosingLite(f)
+            WaitFor(Function() GetPrivate(f, "aryThreadYP") IsNot Nothing, 5)
+            Assert.That(m_iMaxConcurrentWorker, [Is].EqualTo(2))
+            Assert.That(CType(GetPrivate(f, "aryThreadYP"), Array).Length, [Is].EqualTo(2))
+        End Using
+    End Sub
+
+    <Test>
+    Public Sub Settings_CancelLeavesTheExportChoiceAsSaved()
+        Dim iShown As Integer = -1
+        Using f As frmMain = LoadedMainWindow()
+            Answer(Function(d) TypeOf d Is YelloCore.frmOptions,
+                   Sub(d)
+                       CType(d, YelloCore.frmOptions).cboExportTo.SelectedIndex = 2
+                       CType(d, YelloCore.frmOptions).cmdCancel.PerformClick()
+                   End Sub)
+            CallPrivate(f, "mnuOptionsSettings_Click", Nothing, Nothing)
+            Answer(Function(d) TypeOf d Is YelloCore.frmOptions,
+                   Sub(d)
+                       iShown = CType(d, YelloCore.frmOptions).cboExportTo.SelectedIndex
+                       CType(d, YelloCore.frmOptions).cmdCancel.PerformClick()
+                   End Sub)
+            CallPrivate(f, "mnuOptionsSettings_Click", Nothing, Nothing)
+        End Using
+        Assert.That(iShown, [Is].EqualTo(0))
+    End Sub
+
+    <Test>
     Public Sub Settings_OkSavesAndTheNextStartReadsThemAgain()
         Using f As frmMain = LoadedMainWindow()
             Answer(Function(d) TypeOf d Is YelloCore.frmOptions,

@@ -61,6 +61,20 @@ Friend Module Reach
         Return szText
     End Function
 
+    ''' <summary>Runs the window's Shown as the program does: the chooser is answered with Lite, and a message box is closed and its text returned.</summary>
+    Public Function ShownChoosingLite(ByVal f As frmMain) As String
+        Dim szMessage As String = Nothing
+        Dim tMessage As System.Windows.Forms.Timer = Answer(Function(m) m IsNot f AndAlso Not TypeOf m Is YelloCore.frmTrialEdition,
+                                                            Sub(m)
+                                                                szMessage = MessageText(m)
+                                                                m.Close()
+                                                            End Sub)
+        Answer(Function(d) TypeOf d Is YelloCore.frmTrialEdition, Sub(d) CallPrivate(CType(d, YelloCore.frmTrialEdition).dgvEdition, "OnCellClick", New DataGridViewCellEventArgs(0, 0)))
+        CallPrivate(f, "OnShown", EventArgs.Empty)
+        tMessage.Stop()
+        Return szMessage
+    End Function
+
     Public Sub WaitFor(ByVal condition As Func(Of Boolean), ByVal iSeconds As Integer)
         Dim dtEnd As Date = Now.AddSeconds(iSeconds)
         While Not condition() AndAlso Now < dtEnd
