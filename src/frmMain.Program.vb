@@ -97,6 +97,7 @@ Partial Public Class frmMain
     Private Sub cmdKeywordsAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdKeywordsAdd.Click
         If m_frmBrowser Is Nothing Then m_frmBrowser = New BrowserForm
         m_frmBrowser.ShowDialog(Me)
+        ' Under Mono a modal form that ends with Hide leaves its owner disabled.
         Me.Enabled = True
         If m_frmBrowser.MatchCount >= 0 Then
             dgExtractionStatus.Rows.Add(dgExtractionStatus.Rows.Count + 1, StripProxy(m_frmBrowser.LastUrl), LanlezaCore.UrlHelper.GetArchiveSiteName(m_frmBrowser.LastUrl), m_frmBrowser.StartPage, m_frmBrowser.CountText, _
