@@ -32,7 +32,7 @@ Partial Public Class frmMain
         LoadProxyList()
         m_iMainWindowHandle = Me.Handle.ToInt32
         Me.Text = modApp.m_oAppProfile.GetAppTitle()
-        SetUpWorkerSlots()
+        SetUpWorkerSlots(False)
         m_eventCacheRequestContinue = New AutoResetEvent(False)
         m_eventCacheRequestAddNew = New AutoResetEvent(False)
         Directory.CreateDirectory(Application.StartupPath & SUBDIRECTORY_CACHE)
@@ -54,9 +54,10 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Holds the worker count to the chosen edition's table by the settings dialog's rule (Lite
     ''' 2/3/4/5, Pro 3/5/8/10, Unlimited 3/6/10/15; a count outside it becomes its first one),
-    ''' whatever the settings file says, and gives each worker its page-fetch slot.
+    ''' whatever the settings file says, and gives each worker its page-fetch slot. Load leaves the
+    ''' count as it is (bHoldToEdition False), as the edition is not chosen before Shown.
     ''' </summary>
-    Private Sub SetUpWorkerSlots()
+    Private Sub SetUpWorkerSlots(Optional ByVal bHoldToEdition As Boolean = True)
         Dim aCounts() As Integer = Nothing
         Select Case m_oLicense.m_eAppEdition
             Case EAppEdition.Lite
@@ -66,7 +67,7 @@ Partial Public Class frmMain
             Case EAppEdition.Unlimited
                 aCounts = New Integer() {3, 6, 10, 15}
         End Select
-        If aCounts IsNot Nothing AndAlso Array.IndexOf(aCounts, m_iMaxConcurrentWorker) < 0 Then m_iMaxConcurrentWorker = aCounts(0)
+        If bHoldToEdition AndAlso aCounts IsNot Nothing AndAlso Array.IndexOf(aCounts, m_iMaxConcurrentWorker) < 0 Then m_iMaxConcurrentWorker = aCounts(0)
         m_eventCacheRequest = New AutoResetEvent(m_iMaxConcurrentWorker - 1) {}
         For i As Integer = 0 To m_iMaxConcurrentWorker - 1
             m_eventCacheRequest(i) = New AutoResetEvent(False)

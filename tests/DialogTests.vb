@@ -53,14 +53,17 @@ Public Class DialogTests
 
     <Test>
     Public Sub ChooseEdition_TheFilesWorkerCountIsHeldToTheEditionsTable()
-        File.AppendAllText(StartupFile(PATH_OPTIONS_FILE), vbCrLf & "MaxConcurrentWorker=50" & vbCrLf)
-        DeleteAllYPCacheFiles()
-        Using f As frmMain = LoadedMainWindow()
-            ShownChoosingLite(f)
-            WaitFor(Function() GetPrivate(f, "aryThreadYP") IsNot Nothing, 5)
-            Assert.That(m_iMaxConcurrentWorker, [Is].EqualTo(2))
-            Assert.That(CType(GetPrivate(f, "aryThreadYP"), Array).Length, [Is].EqualTo(2))
-        End Using
+        ' Edition, count in the file, count held: Lite's table has no 50, Pro's has 8.
+        For Each aCase() As Integer In New Integer()() {New Integer() {EAppEdition.Lite, 50, 2}, New Integer() {EAppEdition.Pro, 8, 8}}
+            File.WriteAllText(StartupFile(PATH_OPTIONS_FILE), m_szSettings & vbCrLf & "MaxConcurrentWorker=" & aCase(1) & vbCrLf)
+            DeleteAllYPCacheFiles()
+            Using f As frmMain = LoadedMainWindow()
+                ShownChoosingEdition(f, CType(aCase(0), EAppEdition))
+                WaitFor(Function() GetPrivate(f, "aryThreadYP") IsNot Nothing, 5)
+                Assert.That(m_iMaxConcurrentWorker, [Is].EqualTo(aCase(2)))
+                Assert.That(CType(GetPrivate(f, "aryThreadYP"), Array).Length, [Is].EqualTo(aCase(2)))
+            End Using
+        Next
     End Sub
 
     <Test>

@@ -71,7 +71,7 @@ Public Class MainWindowTests
         WriteCache("1" & vbTab & "2" & vbTab & "http://a.test/" & vbTab & "Alpha" & vbTab & "1" & vbTab & "5" & vbTab & "2026-01-02 03:04:05" & vbTab & "120" & vbTab & "120" & vbTab & "120" & vbTab & "N/A")
         File.WriteAllLines(StartupFile(PATH_KEYWORDS_FILE), New String() {"electrician"})
         Using f As frmMain = LoadedMainWindow()
-            Assert.That(ShownChoosingLite(f), Does.Contain(FORMAT_MSGBOX_PARTIAL_EXTRACTION_LICENCE_EXPIRED_LIMIT_REACH))
+            Assert.That(ShownChoosingEdition(f), Does.Contain(FORMAT_MSGBOX_PARTIAL_EXTRACTION_LICENCE_EXPIRED_LIMIT_REACH))
             Assert.That(m_eAppState, [Is].EqualTo(EAppState.EAS_EXPIRED))
             Assert.That(GetPrivate(f, "m_threadYPFreeRunner"), [Is].Null)
         End Using

@@ -114,6 +114,25 @@ Public Class RuleTests
     End Sub
 
     <Test>
+    Public Sub RequestHTMLPage_AProxyWhosePortIsNoNumberIsAnsweredWithNoStatusAndTakenOffline()
+        Using oSite As New LocalSite
+            oSite.Add("/page", "<p>through the proxy</p>")
+            Using f As frmMain = WindowWithOneProxy("127.0.0.1:notaport")
+                m_dicProxyList.Add(oSite.Root.Replace("http://", ""), New clsProxyListItem(oSite.Root.Replace("http://", "")))
+                Dim aArgs() As Object = {0, oSite.Root & "/page", "", "", HTTPINET_STATUS.HTTP_STATUS_NONE, False, False}
+                CallPrivate(f, "RequestHTMLPage", aArgs)
+                WaitFor(Function() f.dgvProxyList.Rows.Count > 1, 5)
+                m_eProxyOption = EProxyOption.None
+                m_dicProxyList.Clear()
+                Assert.That(aArgs(4), [Is].EqualTo(HTTPINET_STATUS.STATUS_OK))
+                Assert.That(f.dgvProxyList.Rows(0).Cells("colProxy").Value, [Is].EqualTo("127.0.0.1:notaport"))
+                Assert.That(f.dgvProxyList.Rows(0).Cells("colFailCount").Value, [Is].EqualTo(1))
+                Assert.That(f.dgvProxyList.Rows(0).Cells("colProxyStatus").Value, [Is].EqualTo(EProxyStatus.enumProxyStateOffline.ToString))
+            End Using
+        End Using
+    End Sub
+
+    <Test>
     Public Sub RequestHTMLPage_WhenEveryProxyIsOfflineWaitsForTheMonitorThenGoesOn()
         Using oSite As New LocalSite
             oSite.Add("/page", "<p>through the proxy</p>")

@@ -61,15 +61,15 @@ Friend Module Reach
         Return szText
     End Function
 
-    ''' <summary>Runs the window's Shown as the program does: the chooser is answered with Lite, and a message box is closed and its text returned.</summary>
-    Public Function ShownChoosingLite(ByVal f As frmMain) As String
+    ''' <summary>Runs the window's Shown as the program does: the chooser is answered with the edition given (Lite by default), and a message box is closed and its text returned.</summary>
+    Public Function ShownChoosingEdition(ByVal f As frmMain, Optional ByVal eEdition As EAppEdition = EAppEdition.Lite) As String
         Dim szMessage As String = Nothing
         Dim tMessage As System.Windows.Forms.Timer = Answer(Function(m) m IsNot f AndAlso Not TypeOf m Is YelloCore.frmTrialEdition,
                                                             Sub(m)
                                                                 szMessage = MessageText(m)
                                                                 m.Close()
                                                             End Sub)
-        Answer(Function(d) TypeOf d Is YelloCore.frmTrialEdition, Sub(d) CallPrivate(CType(d, YelloCore.frmTrialEdition).dgvEdition, "OnCellClick", New DataGridViewCellEventArgs(0, 0)))
+        Answer(Function(d) TypeOf d Is YelloCore.frmTrialEdition, Sub(d) CallPrivate(CType(d, YelloCore.frmTrialEdition).dgvEdition, "OnCellClick", New DataGridViewCellEventArgs(eEdition, 0)))
         CallPrivate(f, "OnShown", EventArgs.Empty)
         tMessage.Stop()
         Return szMessage

@@ -40,6 +40,8 @@ Module Program
             If aArgs(6) <> String.Empty Then File.WriteAllText(aArgs(6), szPage)
         Catch ex As WebException
             If ex.Status = WebExceptionStatus.Timeout Then iStatus = 408
+        Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is IndexOutOfRangeException OrElse TypeOf ex Is UriFormatException
+            ' A proxy the helper cannot use (its port is missing or not a number) gets no answer, status 0.
         End Try
         Directory.CreateDirectory(szFolder)
         Dim szAnswer As String = Path.Combine(szFolder, "Answer_" & aArgs(0) & "_" & aArgs(1))
