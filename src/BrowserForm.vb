@@ -73,12 +73,12 @@ Friend NotInheritable Class BrowserForm
     ''' <param name="szUrlNavigate"></param>
     ''' <remarks></remarks>
     Private Sub Navigate(ByVal szUrlNavigate As String)
-        ' The proxy setting is split on ':'. With more than two fields, the third and fourth are
+        ' The proxy setting is split on ':'. With four fields or more, the third and fourth are
         ' joined as "a:b" and Base64 encoded into a Basic Proxy-Authorization header. For example
-        ' "host:8080:user:pass" sends "user:pass" encoded. With two fields or fewer, it does a
+        ' "host:8080:user:pass" sends "user:pass" encoded. With three fields or fewer, it does a
         ' plain navigate.
         Dim ProxyServer() As String = m_szProxyInUseAddress.Split(":"c)
-        If ProxyServer.Length > 2 Then
+        If ProxyServer.Length > 3 Then
             Dim szProxyAddress As String = ProxyServer(2) & ":" & ProxyServer(3)
             szProxyAddress = Convert.ToBase64String(System.Text.ASCIIEncoding.ASCII.GetBytes(szProxyAddress))
             ' The header string ends with CRLF CRLF, and it is passed as the additional-headers
@@ -96,15 +96,15 @@ Friend NotInheritable Class BrowserForm
     ''' Every navigation in the form goes through here: the constructor, Add, Cancel, Home and Go.
     ''' </summary>
     Private Sub Navigate2(ByVal szUrlNavigate As String)
-        ' An empty proxy setting, or one with at most two colon-separated fields, leaves the URL
-        ' unchanged.
+        ' An empty proxy setting, or one with at most three colon-separated fields, leaves the URL
+        ' unchanged. With "host:port:user:pass" the URL goes behind "http://user:pass@host:port/".
         If m_szProxyInUseAddress <> String.Empty Then
             Dim ProxyServer() As String = m_szProxyInUseAddress.Split(":"c)
-            If ProxyServer.Length > 2 Then
+            If ProxyServer.Length > 3 Then
                 ProxyServer(2) = HttpUtility.UrlEncode(ProxyServer(2))
                 ProxyServer(3) = HttpUtility.UrlEncode(ProxyServer(3))
 
-                MainBrowser.Navigate("http://" & ProxyServer(2) & ":" & ProxyServer(3) & "/" & szUrlNavigate.Replace("http://", String.Empty))
+                MainBrowser.Navigate("http://" & ProxyServer(2) & ":" & ProxyServer(3) & "@" & ProxyServer(0) & ":" & ProxyServer(1) & "/" & szUrlNavigate.Replace("http://", String.Empty))
             Else
                 MainBrowser.Navigate(szUrlNavigate)
             End If
@@ -285,7 +285,7 @@ Friend NotInheritable Class BrowserForm
         SaveFolder = SaveFolder & "\" & NameBox.Text.Trim & "^" & UrlHelper.GetArchiveSitePattern(MainBrowser.Url.OriginalString) & ".gif"
 
         ' The capture runs before anything else touches the browser. Capture2Image resizes and
-        ' moves MainBrowser and never puts it back.
+        ' moves MainBrowser, and puts it back when done.
         Capture2Image(SaveFolder)
 
         ' The page counter is computed on the HTML-decoded, lower-cased body, and MatchCount is
@@ -603,7 +603,7 @@ Friend NotInheritable Class BrowserForm
 
         If AddressBox.Text.Trim <> String.Empty Then
 
-            If AddressBox.Text.ToLower.StartsWith("http://") = False Then
+            If AddressBox.Text.ToLower.StartsWith("http://") = False And AddressBox.Text.ToLower.StartsWith("https://") = False Then
                 AddressBox.Text = "http://" & AddressBox.Text.Trim
             End If
             Navigate2(AddressBox.Text.Trim)
@@ -626,7 +626,7 @@ Friend NotInheritable Class BrowserForm
     ''' The browser is moved to 0,0 and grown to the page's full scroll size plus two system
     ''' metrics, so the whole page is laid out. OleDraw then paints the control into a 32bpp bitmap
     ''' through a GDI+ device context, and the bitmap is saved to the given path. Any failure is
-    ''' swallowed, leaving no new file.
+    ''' swallowed, leaving no new file. The browser then gets its place and size back.
     ''' </summary>
     Private Sub Capture2Image(ByVal szSaveToImageFileName As String)
 
@@ -637,6 +637,7 @@ Friend NotInheritable Class BrowserForm
         Dim iScrollBarHeight As Integer
         Dim hDCTemp As IntPtr
         Dim objBuffer As Bitmap
+        Dim rcBrowserBounds As Rectangle = MainBrowser.Bounds
 
         Try
 
@@ -679,6 +680,9 @@ Friend NotInheritable Class BrowserForm
 
         Catch ex As Exception
         End Try
+        If g IsNot Nothing Then g.Dispose()
+        If objBuffer IsNot Nothing Then objBuffer.Dispose()
+        MainBrowser.Bounds = rcBrowserBounds
 
     End Sub
 

@@ -24,7 +24,7 @@ Public Module ModGlobal
     Public Function StripProxy(ByVal szUrl As String) As String
         Dim aProxy() As String = m_szProxyInUseAddress.Split(":"c)
         If aProxy.Length > 3 Then
-            Dim szPrefix As String = "http://" & Web.HttpUtility.UrlEncode(aProxy(2)) & ":" & Web.HttpUtility.UrlEncode(aProxy(3)) & "/"
+            Dim szPrefix As String = "http://" & Web.HttpUtility.UrlEncode(aProxy(2)) & ":" & Web.HttpUtility.UrlEncode(aProxy(3)) & "@" & aProxy(0) & ":" & aProxy(1) & "/"
             If szUrl.StartsWith(szPrefix) Then Return "http://" & szUrl.Substring(szPrefix.Length)
         End If
         Return szUrl

@@ -562,9 +562,9 @@ _Save_Record:
 
             modYPFree.FinalizeKeywordItem(clsKeywordItem)
 
-            ' The insert result is not acted on. Display, log and the total count follow either
-            ' way.
+            ' A record that could not be stored is not displayed, logged or counted.
             If m_clsYTFreeDB.InsertOutputRecord(clsKeywordItem, szOutputID, szOutputDate, szOutputKeyword, szOutputLocation) <> ErrorCode.SUCCESS Then
+                GoTo _Next_Item
             End If
 
             modYPFree.SpinText(clsKeywordItem)

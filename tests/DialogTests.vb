@@ -174,6 +174,8 @@ Public Class DialogTests
         Dim szTitle As String = Nothing
         Dim bToolbarShown, bLetterRefused, bDigitTaken As Boolean
         Using f As frmMain = LoadedMainWindow()
+            ' A proxy setting of three fields (a user with no password) opens the browser without one.
+            m_szProxyInUseAddress = "127.0.0.1:3128:user"
             Answer(Function(d) TypeOf d Is BrowserForm,
                    Sub(d)
                        Dim b As BrowserForm = CType(d, BrowserForm)
