@@ -55,7 +55,7 @@ Partial Class frmMain
     'Required by the Windows Form Designer: creates the controls that the code reads or writes.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.mc = New System.ComponentModel.Container
+        Me.components = New System.ComponentModel.Container
         Me.mnuMain = New System.Windows.Forms.MenuStrip
         Me.mnuProject = New System.Windows.Forms.ToolStripMenuItem("&Project")
         Me.mnuProjectNew = New System.Windows.Forms.ToolStripMenuItem("&New project", Nothing, AddressOf mnuProjectNew_Click)
@@ -80,7 +80,7 @@ Partial Class frmMain
         Me.cmdLicense = New System.Windows.Forms.Button With {.Name = "cmdLicense", .Text = "Licence", .AutoSize = True}
         Me.cmdKeywordsAdd = New System.Windows.Forms.Button With {.Name = "cmdKeywordsAdd", .Text = "Add keywords", .AutoSize = True}
         Me.picCompare = New System.Windows.Forms.PictureBox With {.Name = "picCompare", .Size = New System.Drawing.Size(32, 28), .BackColor = System.Drawing.Color.SteelBlue, .Cursor = Cursors.Hand}
-        Me.tipMain = New System.Windows.Forms.ToolTip(Me.mc)
+        Me.tipMain = New System.Windows.Forms.ToolTip(Me.components)
         Me.tipMain.SetToolTip(Me.picCompare, "Compare the two ways to add keywords")
         Me.pnlButtons.Controls.AddRange(New System.Windows.Forms.Control() {Me.cmdStart, Me.cmdOptions, Me.cmdLicense, Me.cmdKeywordsAdd, Me.picCompare})
         Me.btnStart = Me.cmdStart

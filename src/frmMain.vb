@@ -15,7 +15,7 @@ Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
     'Required by the Windows Form Designer
-    Private mc As System.ComponentModel.IContainer
+    Private components As System.ComponentModel.IContainer
 
     ''' <summary>
     ''' WithEvents lets handlers attach through Handles clauses. Assigning a new control to one of
@@ -37,7 +37,7 @@ Partial Public Class frmMain
     Friend WithEvents cmdHelp As System.Windows.Forms.Button
     Friend WithEvents cmdLicense As System.Windows.Forms.Button
     Friend WithEvents cmdOpenExportFolder As System.Windows.Forms.Button
-    Friend WithEvents colFirstIndexPage As System.Windows.Forms.DataGridViewtextBoxColumn
+    Friend WithEvents colFirstIndexPage As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents tabMain As System.Windows.Forms.TabControl
     Friend WithEvents tpgInfoView As System.Windows.Forms.TabPage
     Friend WithEvents tpgGridView As System.Windows.Forms.TabPage
@@ -66,54 +66,54 @@ Partial Public Class frmMain
     Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
     Friend WithEvents cmdProxyListProxyEasy As System.Windows.Forms.Button
     Friend WithEvents picCompare As System.Windows.Forms.PictureBox
-    Friend WithEvents colId As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colUrlBase As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colName As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colPageStart As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colPageEnd As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colStartTime As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colExpectedRecords As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colRecordsExtracted As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colRecordsExtractedUnique As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colTotalRecords As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colIndexPage As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colStatus As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colLastUpdateTime As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colBusinessName As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colFullAddress As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colStreetAddress As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colLocality As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colProvince As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colPostalCode As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colTelephone As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colFax As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colMobile As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colEmail As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colWebsite As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colYPLink As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colDesc As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colCategories As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colServices As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colPayment As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colLanguages As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colHours As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colLatitude As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colLongitude As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colRating As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colReview As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colUrlMap As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colWebMobileFriendly As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colUrlMobile As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colWebFlashBased As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colWebTitle As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colWebMetaKeywords As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colWebMetaDesc As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colUrlFacebook As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colWhoIsWebsiteAvailable As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colWhoIsResult As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colWhoIsRegistrant As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colWhoIsRegistrantContact As System.Windows.Forms.DataGridViewtextBoxColumn
-    Friend WithEvents colUrlTwitter As System.Windows.Forms.DataGridViewtextBoxColumn
+    Friend WithEvents colId As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colUrlBase As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colName As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colPageStart As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colPageEnd As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colStartTime As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colExpectedRecords As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colRecordsExtracted As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colRecordsExtractedUnique As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colTotalRecords As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colIndexPage As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colStatus As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colLastUpdateTime As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colBusinessName As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colFullAddress As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colStreetAddress As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colLocality As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colProvince As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colPostalCode As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colTelephone As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colFax As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colMobile As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colEmail As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colWebsite As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colYPLink As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colDesc As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colCategories As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colServices As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colPayment As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colLanguages As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colHours As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colLatitude As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colLongitude As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colRating As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colReview As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colUrlMap As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colWebMobileFriendly As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colUrlMobile As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colWebFlashBased As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colWebTitle As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colWebMetaKeywords As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colWebMetaDesc As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colUrlFacebook As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colWhoIsWebsiteAvailable As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colWhoIsResult As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colWhoIsRegistrant As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colWhoIsRegistrantContact As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colUrlTwitter As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents cmdProxyListSetOffline As System.Windows.Forms.Button
     Friend WithEvents cmdProxyListResetStatus As System.Windows.Forms.Button
     Friend WithEvents tipMain As System.Windows.Forms.ToolTip
@@ -223,11 +223,11 @@ Partial Public Class frmMain
         ' The Finally makes MyBase.Dispose run even if disposing a child component throws, so the
         ' form's own window and controls are still released.
         Try
-            ' mc stays Nothing when the designer added no non-control components. Components are
+            ' components stays Nothing when the designer added no non-control components. Components are
             ' disposed only on an explicit Dispose call, never on the finalizer path where
             ' disposing is False.
-            If disposing AndAlso Not mc Is Nothing Then
-                mc.Dispose()
+            If disposing AndAlso Not components Is Nothing Then
+                components.Dispose()
             End If
         Finally
             MyBase.Dispose(disposing)
