@@ -52,7 +52,7 @@ Friend NotInheritable Class BrowserForm
     ''' it from CancelButton, and tmrReadyAnimation_Tick refreshes it from AddButton when it enables
     ''' the button.
     ''' </summary>
-    Dim mocolorbackColorForGotFocus As Color
+    Dim m_colorAddButtonBack As Color
 
 #End Region
 
@@ -158,7 +158,7 @@ Friend NotInheritable Class BrowserForm
 
         BrowserToolGroup.Visible = False
         BrowserToolCheck.Checked = False
-        mocolorbackColorForGotFocus = CancelButton.BackColor
+        m_colorAddButtonBack = CancelButton.BackColor
 
         ' The form always opens in browse mode: no capture inputs are shown, and ReadyTimer is
         ' stopped.
@@ -215,7 +215,7 @@ Friend NotInheritable Class BrowserForm
             ' Leaving capture mode restores the button colour and stops any flash in progress.
             ' AddButton.Enabled is not reset here; BrowserForm_Shown and wbMain_Navigating do
             ' that.
-            AddButton.BackColor = mocolorbackColorForGotFocus
+            AddButton.BackColor = m_colorAddButtonBack
             ReadyTimer.Stop()
         End If
         ' DoEvents lets the visibility changes paint before control returns.
@@ -413,7 +413,7 @@ Friend NotInheritable Class BrowserForm
     ''' enables it.
     ''' </summary>
     Private Sub BrowserForm_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
-        AddButton.BackColor = mocolorbackColorForGotFocus
+        AddButton.BackColor = m_colorAddButtonBack
         PageStartCheck.Checked = False
         PageEndCheck.Checked = False
         AddButton.Enabled = False
@@ -490,7 +490,7 @@ Friend NotInheritable Class BrowserForm
     ''' Handles PageStartCheck. Ticking it empties the box for manual entry; unticking it restores
     ''' the start page derived from the current URL.
     ''' </summary>
-    Private Sub chkCapturePageEnd_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PageStartCheck.CheckedChanged
+    Private Sub PageStartCheck_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PageStartCheck.CheckedChanged
         PageStartBox.ReadOnly = Not PageStartCheck.Checked
 
         If PageStartCheck.Checked = True Then
@@ -505,7 +505,7 @@ Friend NotInheritable Class BrowserForm
     ''' Handles PageEndCheck. Ticking it empties the box; unticking it puts back the "To"
     ''' placeholder that means no end page.
     ''' </summary>
-    Private Sub CheckBox2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PageEndCheck.CheckedChanged
+    Private Sub PageEndCheck_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PageEndCheck.CheckedChanged
         PageEndBox.ReadOnly = Not PageEndCheck.Checked
 
         If PageEndCheck.Checked = True Then
@@ -545,28 +545,28 @@ Friend NotInheritable Class BrowserForm
 
     Private Sub tmrReadyAnimation_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ReadyTimer.Tick
         ' Static, so the flash count survives between ticks.
-        Static m_intFlashing As Integer
+        Static iFlashCount As Integer
         ' The first tick, after the 2000 ms designer interval, enables Add and switches to 200 ms
         ' ticks. Toggling Enabled off and on restarts the timer with the new interval.
         If AddButton.Enabled = False Then
             AddButton.Enabled = True
             ReadyTimer.Enabled = False
             ReadyTimer.Interval = 200
-            mocolorbackColorForGotFocus = AddButton.BackColor
-            m_intFlashing = 0
+            m_colorAddButtonBack = AddButton.BackColor
+            iFlashCount = 0
             ReadyTimer.Enabled = True
         Else
-            m_intFlashing = m_intFlashing + 1
+            iFlashCount = iFlashCount + 1
             ' Odd ticks show yellow and even ticks restore the colour. The tenth tick is even, so
             ' the flash ends on the normal colour, and the interval returns to 2000 ms for the
             ' next capture.
-            If m_intFlashing Mod 2 = 1 Then
+            If iFlashCount Mod 2 = 1 Then
                 AddButton.BackColor = Color.Yellow
             Else
-                AddButton.BackColor = mocolorbackColorForGotFocus
+                AddButton.BackColor = m_colorAddButtonBack
             End If
 
-            If m_intFlashing >= 10 Then
+            If iFlashCount >= 10 Then
                 ReadyTimer.Enabled = False
                 ReadyTimer.Interval = 2000
             End If

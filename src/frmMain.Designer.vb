@@ -85,7 +85,7 @@ Partial Class frmMain
         Me.pnlButtons.Controls.AddRange(New System.Windows.Forms.Control() {Me.cmdStart, Me.cmdOptions, Me.cmdLicense, Me.cmdKeywordsAdd, Me.picCompare})
         Me.btnStart = Me.cmdStart
         Me.btnProjectStartStop = Me.cmdStart
-        Me.btnCettings = Me.cmdOptions
+        Me.btnSettings = Me.cmdOptions
         '
         'tabs
         '
@@ -197,7 +197,7 @@ Partial Class frmMain
     Friend WithEvents mnuMain As System.Windows.Forms.MenuStrip
     Friend WithEvents mnuProject, mnuProjectNew, mnuProjectList, mnuTool, mnuOptionsSettings, mnuToolDuplicateRecord, mnuHelp, mnuUpgradePurchase, mnuHelpPCInfo As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents pnlButtons, pnlProxyCounters As System.Windows.Forms.FlowLayoutPanel
-    Friend btnStart, btnProjectStartStop, btnCettings As System.Windows.Forms.Button
+    Friend btnStart, btnProjectStartStop, btnSettings As System.Windows.Forms.Button
     Friend dgExtractionStatus, dgvProjects, dgvExportFields As System.Windows.Forms.DataGridView
 End Class
 

@@ -132,7 +132,7 @@ Partial Public Class frmMain
     Private Sub EnableControls(ByVal bStart As Boolean, ByVal bSettings As Boolean, ByVal bLicense As Boolean, ByVal bKeywordsAdd As Boolean, ByVal bCompare As Boolean, _
                                ByVal bProjects As Boolean, ByVal bTool As Boolean, ByVal bHelp As Boolean, ByVal bProjectMenu As Boolean)
         btnStart.Enabled = bStart
-        btnCettings.Enabled = bSettings
+        btnSettings.Enabled = bSettings
         cmdLicense.Enabled = bLicense
         cmdKeywordsAdd.Enabled = bKeywordsAdd
         picCompare.Enabled = bCompare Or bKeywordsAdd
@@ -320,7 +320,7 @@ Partial Public Class frmMain
         txtProxyOffline.Text = CStr(m_dicProxyList.Count - GetActiveProxyCount())
     End Sub
 
-    Private Function FindBestProxySuccssRate(ByVal alProxies As ArrayList) As Double
+    Private Function FindBestProxySuccessRate(ByVal alProxies As ArrayList) As Double
         Dim dblBest As Double = 0
         For Each oItem As clsProxyListItem In alProxies
             If oItem.SuccessRate > dblBest Then dblBest = oItem.SuccessRate

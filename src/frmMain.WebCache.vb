@@ -233,7 +233,7 @@ Partial Public Class frmMain
                         MsgBox(FORMAT_MSGBOX_PARTIAL_EXTRACTION_LICENCE_EXPIRED_YOUR_ARE_REG, MsgBoxStyle.Information, m_szAppProductName)
                     End If
 
-                    Me.btnCettings.Enabled = True
+                    Me.btnSettings.Enabled = True
                     m_eAppState = EAppState.EAS_EXPIRED
                 End If
             Else
@@ -348,7 +348,7 @@ Partial Public Class frmMain
     Private Function RequestHTMLPage(ByVal e As Integer, ByVal URLBase As String, ByVal URLNext As String, ByRef URLCreated As String, ByRef HTTPStatus As YelloCore.modGlobal.HTTPINET_STATUS, ByVal useProxy As Boolean, ByVal isChildWindowToCNet As Boolean) As YelloCore.modGlobal.ErrorCode
 
         Dim dtProxyUsed As Date
-        Dim iiiTemp As Integer
+        Dim iRecordsExtractedUnique As Integer
         Try
             Dim pathTempDirectoryName As String
             Dim iWindowHandle As Integer = -1
@@ -383,10 +383,10 @@ Partial Public Class frmMain
                 End While
 
 
-                ' A maximum below 1 means no record limit. iiiTemp receives the current unique
-                ' count from the call.
-                If m_iOptionRecordsToExtractMax >= 1 AndAlso m_oYellowPagesScrape.m_aRecordsExtractedUnique(False, iiiTemp) = ErrorCode.ERROR_SUCCESS Then
-                    If iiiTemp >= m_iOptionRecordsToExtractMax Then
+                ' A maximum below 1 means no record limit. iRecordsExtractedUnique receives the
+                ' current unique count from the call.
+                If m_iOptionRecordsToExtractMax >= 1 AndAlso m_oYellowPagesScrape.m_aRecordsExtractedUnique(False, iRecordsExtractedUnique) = ErrorCode.ERROR_SUCCESS Then
+                    If iRecordsExtractedUnique >= m_iOptionRecordsToExtractMax Then
                         Return ErrorCode.EC_RECORDS_EXTRACTED_REACH_THRESHOLD
                     End If
                 End If

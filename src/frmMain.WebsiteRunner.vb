@@ -106,7 +106,7 @@ Partial Public Class frmMain
                                 Dim bFoundBetterProxy As Boolean
 
                                 bFoundBetterProxy = False
-                                dblBestProxySuccessSum = FindBestProxySuccssRate(arrlistProxyList)
+                                dblBestProxySuccessSum = FindBestProxySuccessRate(arrlistProxyList)
 
                                 For iIndex = 0 To arrlistProxyList.Count - 1
                                     objProxyListItem_ProxyInUse = arrlistProxyList(iIndex)
@@ -250,7 +250,7 @@ NormalReturn:
 
         Const TIME_BETWEEN_REQUESTS_IN_MS As Integer = 2000
 
-        Dim clsKeywordItem As New clsKeywordItem
+        Dim objKeywordItem As New clsKeywordItem
 
         ' main worker loop
         Dim http As New clsHTTP
@@ -293,7 +293,7 @@ _Loop_Main:
         objHTTPINETStatusCode = 0
         bUseAltFetch = False
         bMainDetailsExtracted = False
-        clsKeywordItem.Clear()
+        objKeywordItem.Clear()
 
         'end: clear task variables
 
@@ -306,8 +306,8 @@ _Loop_Main:
         End If
 
         ' Only these two results wait 6 s and poll again. Any other result, a failure code
-        ' included, goes on with clsKeywordItem as filled.
-        Select Case m_clsYTFreeDB.GetNextKeywordItem(clsKeywordItem)
+        ' included, goes on with objKeywordItem as filled.
+        Select Case m_clsYTFreeDB.GetNextKeywordItem(objKeywordItem)
             Case ErrorCode.KEYWORDS_SCRAPE_COMPLETE, ErrorCode.KEYWORDS_NEXTITEM_ALREADY_IN_PROCESSING
                 If m_bAppExitCalled Then
                     GoTo _Exit
@@ -316,12 +316,12 @@ _Loop_Main:
                 GoTo _Loop_Main
         End Select
 
-        modYPFree.SpinText(clsKeywordItem)
+        modYPFree.SpinText(objKeywordItem)
 
         ' An empty keyword skips to saving, where nothing is written. A keyword of "N/A" is still
         ' saved as a record full of placeholders.
-        If clsKeywordItem.Keywords <> String.Empty AndAlso clsKeywordItem.Keywords <> "N/A" Then
-            szCrawledPage = clsKeywordItem.Keywords
+        If objKeywordItem.Keywords <> String.Empty AndAlso objKeywordItem.Keywords <> "N/A" Then
+            szCrawledPage = objKeywordItem.Keywords
 
             If GetActiveProxyCount() = 0 Then
                 DoStatusText("No active proxies available")
@@ -348,11 +348,11 @@ _Loop_Main:
                 GoTo _Search_Failed
             End If
 
-            modYPFree.m_YPFree_Search.ParseSearchPage(True, szFullPageHTML, clsKeywordItem)
+            modYPFree.m_YPFree_Search.ParseSearchPage(True, szFullPageHTML, objKeywordItem)
 
 ' Also re-entered after a successful retry from _Search_Failed.
 _Website_Check:
-            If clsKeywordItem.WebsiteURL = String.Empty OrElse clsKeywordItem.WebsiteURL = "N/A" Then
+            If objKeywordItem.WebsiteURL = String.Empty OrElse objKeywordItem.WebsiteURL = "N/A" Then
                 GoTo _Save_Record
             End If
 
@@ -360,12 +360,12 @@ _Website_Check:
                 szFinalURL = String.Empty
                 ' Uses its own page buffer. The status it sets is overwritten by the full fetch
                 ' below, or unused if saving follows.
-                http.GetPage(clsKeywordItem.WebsiteURL, szMobilePageHTML, objHTTPINETStatusCode, False, szCookies, Encoding.UTF8, True, -1, True, szFinalURL, String.Empty)
-                clsKeywordItem.IsMobileFriendly = IsMobileWebpage(szMobilePageHTML)
-                If clsKeywordItem.IsMobileFriendly Then
-                    clsKeywordItem.MobileURL = szFinalURL
+                http.GetPage(objKeywordItem.WebsiteURL, szMobilePageHTML, objHTTPINETStatusCode, False, szCookies, Encoding.UTF8, True, -1, True, szFinalURL, String.Empty)
+                objKeywordItem.IsMobileFriendly = IsMobileWebpage(szMobilePageHTML)
+                If objKeywordItem.IsMobileFriendly Then
+                    objKeywordItem.MobileURL = szFinalURL
                 Else
-                    clsKeywordItem.MobileURL = "N/A"
+                    objKeywordItem.MobileURL = "N/A"
                 End If
             End If
 
@@ -373,13 +373,13 @@ _Website_Check:
                 GoTo _Save_Record
             End If
 
-            szCrawledPage = clsKeywordItem.WebsiteURL
+            szCrawledPage = objKeywordItem.WebsiteURL
             ' BaseURL must be set before any page is processed, because FindContactPageLink builds
             ' links from it.
-            clsKeywordItem.BaseURL = GetBaseURL(szCrawledPage)
+            objKeywordItem.BaseURL = GetBaseURL(szCrawledPage)
             szFullPageHTML = String.Empty
             DoStatusText(szCrawledPage)
-            http.GetPage(clsKeywordItem.WebsiteURL, szFullPageHTML, objHTTPINETStatusCode, False, szCookies, Encoding.UTF8, True, -1, False, String.Empty, String.Empty)
+            http.GetPage(objKeywordItem.WebsiteURL, szFullPageHTML, objHTTPINETStatusCode, False, szCookies, Encoding.UTF8, True, -1, False, String.Empty, String.Empty)
             GoTo _Process_Pages
 
 _Search_Failed:
@@ -399,7 +399,7 @@ _Search_Failed:
                         objHTTPINETStatusCode, False, False)
 
                 If objHTTPINETStatusCode = HTTPINET_STATUS.STATUS_OK Then
-                    modYPFree.m_YPFree_Search.ParseSearchPage(True, szFullPageHTML, clsKeywordItem)
+                    modYPFree.m_YPFree_Search.ParseSearchPage(True, szFullPageHTML, objKeywordItem)
                     GoTo _Website_Check
                 End If
                 szErrMsg = "STATUS CODE from HTTP GET Failed: " & objHTTPINETStatusCode.ToString
@@ -408,7 +408,7 @@ _Search_Failed:
                 DebugMsg(CInt(oParse), Application.StartupPath & "\Logs\Debug_" & Now.ToString("yyyyMMdd'.log'"), modYPFree.m_YPFree_db.m_szName & " - Crawler.vb - sub _ThreadProcYPFreeRunner", szErrMsg)
                 DoDisplayMain(0, szErrMsg, Color.Black, False, True)
 
-                m_clsYTFreeDB.ResetNextKeywordItem(clsKeywordItem)
+                m_clsYTFreeDB.ResetNextKeywordItem(objKeywordItem)
 
                 GoTo _Next_Item
             End If
@@ -440,8 +440,8 @@ _Process_Pages_Check_Paused:
 
             If objHTTPINETStatusCode = HTTPINET_STATUS.STATUS_OK Then
                 ' Only pages fetched with OK count toward the 5-page limit.
-                If Not clsKeywordItem.PagesVisited.Contains(szCrawledPage) Then
-                    clsKeywordItem.PagesVisited.Add(szCrawledPage)
+                If Not objKeywordItem.PagesVisited.Contains(szCrawledPage) Then
+                    objKeywordItem.PagesVisited.Add(szCrawledPage)
                 End If
 
                 szFullPageHTML = PreprocessHtmlPage(szFullPageHTML)
@@ -451,8 +451,8 @@ _Process_Pages_Check_Paused:
                 ElseIf szFullPageHTML <> String.Empty Then
                     ' Runs before HtmlDecode so href quoting is intact. It runs only until one
                     ' contact link has been found for the item.
-                    If clsKeywordItem.ContactPageLink = String.Empty Then
-                        FindContactPageLink(clsKeywordItem, szFullPageHTML)
+                    If objKeywordItem.ContactPageLink = String.Empty Then
+                        FindContactPageLink(objKeywordItem, szFullPageHTML)
                     End If
 
                     szFullPageHTML = System.Web.HttpUtility.HtmlDecode(szFullPageHTML)
@@ -461,36 +461,36 @@ _Process_Pages_Check_Paused:
                     ' Name, description and address come from the first non-empty page only.
                     If Not bMainDetailsExtracted Then
                         bMainDetailsExtracted = True
-                        clsKeywordItem.ExtractBusinessName(szCrawledPage, szFullPageHTML)
-                        clsKeywordItem.ExtractDescription(szCrawledPage, szFullPageHTML)
-                        clsKeywordItem.ExtractAddress(szCrawledPage, szFullPageHTML)
+                        objKeywordItem.ExtractBusinessName(szCrawledPage, szFullPageHTML)
+                        objKeywordItem.ExtractDescription(szCrawledPage, szFullPageHTML)
+                        objKeywordItem.ExtractAddress(szCrawledPage, szFullPageHTML)
                     End If
 
                     ' The single email and site phone are taken from the first page that yields
                     ' them. The multi-value extractors run on every page.
-                    If clsKeywordItem.Email = String.Empty Then
-                        clsKeywordItem.ExtractEmail(szCrawledPage, szFullPageHTML)
+                    If objKeywordItem.Email = String.Empty Then
+                        objKeywordItem.ExtractEmail(szCrawledPage, szFullPageHTML)
                     End If
 
-                    If clsKeywordItem.WebsitePhone = String.Empty Then
-                        clsKeywordItem.ExtractWebsitePhone(szCrawledPage, szFullPageHTML)
+                    If objKeywordItem.WebsitePhone = String.Empty Then
+                        objKeywordItem.ExtractWebsitePhone(szCrawledPage, szFullPageHTML)
                     End If
 
-                    clsKeywordItem.ExtractEmails(szCrawledPage, szFullPageHTML, True)
-                    clsKeywordItem.ExtractPhones(szCrawledPage, szFullPageHTML, True)
-                    clsKeywordItem.ExtractSocialLink(szFullPageHTML, "facebook.com")
-                    clsKeywordItem.ExtractSocialLink(szFullPageHTML, "twitter.com")
+                    objKeywordItem.ExtractEmails(szCrawledPage, szFullPageHTML, True)
+                    objKeywordItem.ExtractPhones(szCrawledPage, szFullPageHTML, True)
+                    objKeywordItem.ExtractSocialLink(szFullPageHTML, "facebook.com")
+                    objKeywordItem.ExtractSocialLink(szFullPageHTML, "twitter.com")
                 End If
 
                 ' For example, the home page plus 4 followed links ends the crawl.
-                If clsKeywordItem.PagesVisited.Count >= 5 Then
+                If objKeywordItem.PagesVisited.Count >= 5 Then
                     GoTo _Save_Record
                 End If
 
-                If clsKeywordItem.LinksToVisit.Count > 0 Then
+                If objKeywordItem.LinksToVisit.Count > 0 Then
                     objHTTPINETStatusCode = 0
-                    szCrawledPage = CStr(clsKeywordItem.LinksToVisit(0))
-                    clsKeywordItem.LinksToVisit.RemoveAt(0)
+                    szCrawledPage = CStr(objKeywordItem.LinksToVisit(0))
+                    objKeywordItem.LinksToVisit.RemoveAt(0)
                     szFullPageHTML = String.Empty
                     DoStatusText(szCrawledPage)
 
@@ -527,8 +527,8 @@ _Process_Pages_Check_Paused:
 ' Placeholders must be in place before FinalizeKeywordItem and the insert, which receive the item
 ' as it stands here.
 _Save_Record:
-        If clsKeywordItem.Keywords <> String.Empty Then
-            With clsKeywordItem
+        If objKeywordItem.Keywords <> String.Empty Then
+            With objKeywordItem
                 If .WebsiteURL = "N/A" Or .WebsiteURL = String.Empty Then .WebsiteURL = "N/A"
                 If .BusinessName = String.Empty Then .BusinessName = "N/A"
                 If .Category = String.Empty Then .Category = "N/A"
@@ -560,22 +560,22 @@ _Save_Record:
                 If .Notes = String.Empty Then .Notes = "N/A"
             End With
 
-            modYPFree.FinalizeKeywordItem(clsKeywordItem)
+            modYPFree.FinalizeKeywordItem(objKeywordItem)
 
             ' A record that could not be stored is not displayed, logged or counted.
-            If m_clsYTFreeDB.InsertOutputRecord(clsKeywordItem, szOutputID, szOutputDate, szOutputKeyword, szOutputLocation) <> ErrorCode.SUCCESS Then
+            If m_clsYTFreeDB.InsertOutputRecord(objKeywordItem, szOutputID, szOutputDate, szOutputKeyword, szOutputLocation) <> ErrorCode.SUCCESS Then
                 GoTo _Next_Item
             End If
 
-            modYPFree.SpinText(clsKeywordItem)
+            modYPFree.SpinText(objKeywordItem)
 
             ' Serialises display, log writing and the m_iTotalRecords increment across worker
             ' threads.
             SyncLock m_oLockGetNextURL
-                szErrMsg = modYPFree.m_YPFree_Search.FormatRecordForDisplay(clsKeywordItem, szOutputID, szOutputDate, szOutputKeyword, szOutputLocation)
+                szErrMsg = modYPFree.m_YPFree_Search.FormatRecordForDisplay(objKeywordItem, szOutputID, szOutputDate, szOutputKeyword, szOutputLocation)
                 DoDisplayMain(0, szErrMsg, Color.Black, False, True)
-                DoDisplayOutputRecord(clsKeywordItem, szOutputID, szOutputDate, szOutputKeyword, szOutputLocation)
-                szErrMsg = modYPFree.m_YPFree_Search.FormatRecordForLog(clsKeywordItem, szOutputID, szOutputDate, szOutputKeyword, szOutputLocation)
+                DoDisplayOutputRecord(objKeywordItem, szOutputID, szOutputDate, szOutputKeyword, szOutputLocation)
+                szErrMsg = modYPFree.m_YPFree_Search.FormatRecordForLog(objKeywordItem, szOutputID, szOutputDate, szOutputKeyword, szOutputLocation)
                 DebugMsg(CInt(oParse), Application.StartupPath & "\Logs\Debug_" & Now.ToString("yyyyMMdd'.log'"), modYPFree.m_YPFree_db.m_szName & " - Crawler.vb - sub _ThreadProcYPFreeRunner", szErrMsg)
                 m_iTotalRecords += 1
             End SyncLock
