@@ -172,8 +172,6 @@ Friend NotInheritable Class BrowserForm
     ''' </summary>
     Private Sub RenderMode(ByVal bCaptureMode As Boolean)
 
-        Dim szCaptureState As String = String.Empty
-
         AdviseLabel.Visible = Not bCaptureMode
         NameLabel.Visible = bCaptureMode
         NameBox.Visible = bCaptureMode
@@ -518,16 +516,15 @@ Friend NotInheritable Class BrowserForm
 
     ''' <summary>
     ''' Both page boxes share this digit-only filter. The two ranges are the top-row and keypad
-    ''' digit key codes of the Keys enumeration, plus Back, Delete, Left, Right, Home and End. Every
-    ''' other key press is suppressed. With MaxLength 6, the highest value that can be typed is
-    ''' 999999.
+    ''' digit keys. Every other key press, Back and Delete included, is suppressed. With MaxLength
+    ''' 6, the highest value that can be typed is 999999.
     ''' </summary>
     Private Sub txtPageNumber_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles PageEndBox.KeyDown, PageStartBox.KeyDown
-        If e.KeyCode >= 48 And e.KeyCode <= 57 Then
+        If e.KeyCode >= Keys.D0 And e.KeyCode <= Keys.D9 Then
             Exit Sub
         End If
 
-        If e.KeyCode >= 96 And e.KeyCode <= 105 Then
+        If e.KeyCode >= Keys.NumPad0 And e.KeyCode <= Keys.NumPad9 Then
             Exit Sub
         End If
 

@@ -403,31 +403,31 @@ Partial Public Class frmMain
                     ' Reverse of the slider mapping above. A slider value outside 0 to 3 leaves
                     ' m_iMaxConcurrentWorker unchanged.
                     Select Case m_frmOptionsInstance.tbrPcPower.Value
-                        Case (0)
+                        Case 0
                             m_iMaxConcurrentWorker = 2
-                        Case (1)
+                        Case 1
                             m_iMaxConcurrentWorker = 3
                         Case 2
                             m_iMaxConcurrentWorker = 4
-                        Case (3)
+                        Case 3
                             m_iMaxConcurrentWorker = 5
                     End Select
                 Case EAppEdition.Pro
                     Select Case m_frmOptionsInstance.tbrPcPower.Value
-                        Case (0)
+                        Case 0
                             m_iMaxConcurrentWorker = 3
-                        Case (1)
+                        Case 1
                             m_iMaxConcurrentWorker = 5
                         Case 2
                             m_iMaxConcurrentWorker = 8
-                        Case (3)
+                        Case 3
                             m_iMaxConcurrentWorker = 10
                     End Select
                 Case EAppEdition.Unlimited
                     Select Case m_frmOptionsInstance.tbrPcPower.Value
-                        Case (0)
+                        Case 0
                             m_iMaxConcurrentWorker = 3
-                        Case (1)
+                        Case 1
                             m_iMaxConcurrentWorker = 6
                         Case 2
                             m_iMaxConcurrentWorker = 10

@@ -442,7 +442,7 @@ Partial Public Class frmMain
                     'if page index read from cache folder then return 200
                     If ReadHtmlPageFromCacheFolder(m_oUrlTools.StripProxyBase(m_oExtractionCompleted.m_szUrlBase), m_oUrlTools.StripProxyNext(m_oExtractionCompleted.m_szUrlNext), URLCreated) = ErrorCode.ERROR_SUCCESS Then
                         'set the response to be 200, so it proceed to extract from the page
-                        HTTPStatus = 200
+                        HTTPStatus = HTTPINET_STATUS.STATUS_OK
                     Else
                         If m_bOptionYPIndexPageImageLog Then
                             ' The folder name includes the current time, so requests made at
@@ -536,7 +536,7 @@ Partial Public Class frmMain
 
                     ' A 200 status ends the retries. Any other status tries again while the count
                     ' allows.
-                    If HTTPStatus = 200 Then
+                    If HTTPStatus = HTTPINET_STATUS.STATUS_OK Then
 
                         Exit Do
                     Else

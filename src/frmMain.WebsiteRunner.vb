@@ -199,7 +199,6 @@ NormalReturn:
         Const SYNCHRONIZE As Integer = &H100000
 
         Dim hProc As Integer
-        Dim retval As Integer
         Dim hWnd As Integer
         Dim strClass As String
         Dim strCaption As String
@@ -220,7 +219,7 @@ NormalReturn:
             ' top-level windows only
 
             If GetParent(hWnd) = 0 Then
-                retval = GetWindowThreadProcessId(hWnd, p)
+                GetWindowThreadProcessId(hWnd, p)
 
                 If p = PID Then
                     blnFound = True
@@ -256,16 +255,11 @@ NormalReturn:
         Dim http As New clsHTTP
         Dim szCookies As String = String.Empty
         Dim szFullPageHTML As String = String.Empty
-        Dim iSearchResultsStartCounter As Integer = 0
-        Dim iTempDistance As Integer = 0
-        Dim bHasAdultContent As Boolean = False
-        Dim bDetailsPageExtracted As Boolean = False
         Dim szErrMsg As String = String.Empty
         Dim szOutputID As String = String.Empty
         Dim szOutputDate As String = String.Empty
         Dim szOutputKeyword As String = String.Empty
         Dim szOutputLocation As String = String.Empty
-        Dim iErrNumber As Integer = 0
         Dim bUseAltFetch As Boolean = False
         Dim iTempRecordCount As Integer = 0
         Dim bMainDetailsExtracted As Boolean = False
@@ -290,7 +284,7 @@ _Loop_Main:
         szMobilePageHTML = String.Empty
         szErrMsg = String.Empty
 
-        objHTTPINETStatusCode = 0
+        objHTTPINETStatusCode = HTTPINET_STATUS.HTTP_STATUS_NONE
         bUseAltFetch = False
         bMainDetailsExtracted = False
         objKeywordItem.Clear()
@@ -488,7 +482,7 @@ _Process_Pages_Check_Paused:
                 End If
 
                 If objKeywordItem.LinksToVisit.Count > 0 Then
-                    objHTTPINETStatusCode = 0
+                    objHTTPINETStatusCode = HTTPINET_STATUS.HTTP_STATUS_NONE
                     szCrawledPage = CStr(objKeywordItem.LinksToVisit(0))
                     objKeywordItem.LinksToVisit.RemoveAt(0)
                     szFullPageHTML = String.Empty
@@ -514,7 +508,7 @@ _Process_Pages_Check_Paused:
                 GoTo _Save_Record
             End If
 
-            objHTTPINETStatusCode = 0
+            objHTTPINETStatusCode = HTTPINET_STATUS.HTTP_STATUS_NONE
             szFullPageHTML = String.Empty
             RequestHTMLPage(CInt(oParse), szCrawledPage, String.Empty, szFullPageHTML, objHTTPINETStatusCode, False, True)
             If objHTTPINETStatusCode <> HTTPINET_STATUS.STATUS_OK Then
