@@ -537,10 +537,10 @@ Partial Public Class frmMain
             If m_eProxyOption <> eProxyMode Then
                 ' The proxy window is closed and released on a mode change so no window set up for
                 ' the previous mode stays in use.
-                If wbpx Is Nothing = False Then
-                    wbpx.Close()
-                    wbpx.Dispose()
-                    wbpx = Nothing
+                If m_frmProxyBrowser Is Nothing = False Then
+                    m_frmProxyBrowser.Close()
+                    m_frmProxyBrowser.Dispose()
+                    m_frmProxyBrowser = Nothing
                 End If
             End If
 

@@ -16,7 +16,7 @@ Partial Public Class frmMain
     Private g_bMainFormRefresh As Boolean
     Private threadProxyListDownloader, threadProxyListExpireTimer, m_tNoIE, threadProxyBrowser, threadSingleProxyTest As Thread
     Private dtProjectId, dtTotalItemCount, dtExport, dtProject, dtProjectItems, dgvDBDestination As New DataTable
-    Private wbpx As Form
+    Private m_frmProxyBrowser As Form
     Private m_eKeywordsScrapeState As EKeywordsScrapeState
 
     Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
